@@ -101,9 +101,7 @@ Public Class ComprasNetMainForm
     End Sub
 
     Private Sub RCFROMINVBarButtonItem_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles RCFROMINVBarButtonItem.ItemClick
-        ' The option string differs from the code shown in this button's caption; editing one does
-        ' not change the other.
-        PerformOption(NameOf(RCFROMINVBarButtonItem_ItemClick), "GeneraRCFromInvent")
+        PerformOption(NameOf(RCFROMINVBarButtonItem_ItemClick), "RCFROMINV")
     End Sub
 
     Private Sub CHKCOMBarButtonItem_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles CHKCOMBarButtonItem.ItemClick

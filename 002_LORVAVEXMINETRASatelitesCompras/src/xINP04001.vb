@@ -107,7 +107,7 @@ Public Class xINP04001
     End Sub
 
     Sub MostrarReporte()
-        Dim depBAL As New CLS_BasicReportBAL
+        Dim depBAL As New InventCore.BusinessLayer.CLS_BasicReportBAL
         Dim rptViewer As New CLS_Report
         Dim rptBAL As New CLS_ReportBAL
         Dim _PerformReportParameters As New ArrayList

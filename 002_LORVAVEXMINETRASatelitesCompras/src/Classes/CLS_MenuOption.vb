@@ -34,9 +34,7 @@ Namespace Classes
                     Case "POLIZAAJUSTE"
                         GeneraPolizaAjuste(ParameterList(0))
                     Case "SENDMAIL"
-                        ' The body argument is ParameterList(0), the same entry that is passed as
-                        ' the sender.
-                        SendMail(ParameterList(0), ParameterList(1), ParameterList(2), ParameterList(3), ParameterList(0))
+                        SendMail(ParameterList(0), ParameterList(1), ParameterList(2), ParameterList(3), If(ParameterList.Count > 4, ParameterList(4), ""))
                     Case "ASISTENTE"
                         PerformAsistente()
                     Case "ESTATUS"

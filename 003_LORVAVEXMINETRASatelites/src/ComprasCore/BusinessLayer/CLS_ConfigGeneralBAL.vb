@@ -463,7 +463,7 @@ Namespace ComprasCore.BusinessLayer
             Dim BookEO As CLS_BookInfo = New CoreFoundation.eBook.BusinessLayer.CLS_Book().GetBook(BookName)
             Try
                 'Departamento Ajustes
-                Dim DeptoBLL As New CLS_DepartamentoBAL()
+                Dim DeptoBLL As New InventCore.BusinessLayer.CLS_DepartamentoBAL()
                 Dim TemplateHelpId As Integer = DeptoBLL.GetHelp_Departamento
                 ' Each lookup matches FieldName, section "E" and this book's template. When no
                 ' field matches, the block is skipped without error; when several match, only the
@@ -577,7 +577,7 @@ Namespace ComprasCore.BusinessLayer
         Public Sub ImportConfigGeneral()
 
             Dim BookEO As CLS_BookInfo = New CoreFoundation.eBook.BusinessLayer.CLS_Book().GetBook(BookName)
-            Dim DeptoBLL As New CLS_DepartamentoBAL()
+            Dim DeptoBLL As New InventCore.BusinessLayer.CLS_DepartamentoBAL()
             Dim ProviderBLL As New InventCore.BusinessLayer.CLS_SupplierBAL
 
             Try

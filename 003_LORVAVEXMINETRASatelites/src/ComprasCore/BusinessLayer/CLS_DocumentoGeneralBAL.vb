@@ -9,7 +9,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects
 Imports LORVAVEX.MINETRA.Satelites.ComprasCore.DataLayer
 Imports LORVAVEX.MINETRA.Satelites.ComprasCore.EntityObjects
 Imports LORVAVEX.MINETRA.Satelites.InventCore.BusinessLayer
-Imports LORVAVEX.MINETRA.Satelites.InventCore.EntityObjects
+Imports CLS_DepartamentoInfo = LORVAVEX.MINETRA.Satelites.InventCore.EntityObjects.CLS_DepartamentoInfo
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.GLOBAL
 
@@ -2303,11 +2303,7 @@ Public Class CLS_DocumentoGeneralBAL
                     ' match the numeric TipodeDocumento field, so it must be digits.
                     FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND ( [" & "Estatus" & "] = 'N' OR [" & "Estatus" & "] = 'PS' OR [" & "Estatus" & "] = 'F' )"
                 Else
-                    ' Historic rows are every status except N and PS. The active selection also
-                    ' accepts F, so a document in F appears in both the active and the historic
-                    ' subset. The statuses listed in the historic description are not checked one
-                    ' by one.
-                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND ( [" & "Estatus" & "] <> 'N' AND [" & "Estatus" & "] <> 'PS' )"
+                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND ( [" & "Estatus" & "] <> 'N' AND [" & "Estatus" & "] <> 'PS' AND [" & "Estatus" & "] <> 'F' )"
                 End If
 
                 Dim oFilterTipo As eBook.BusinessLayer.CLS_TemplateFilters_Detail = New eBook.BusinessLayer.CLS_TemplateFilters_Detail
@@ -2459,11 +2455,11 @@ Public Class CLS_DocumentoGeneralBAL
 
                 FilterInfo.TemplateId = TemplateId
                 If activo Then
-                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND [" & "ClaveDepartamen" & "] = " & CveDepto _
-                        & " AND ( [" & "Estatus" & "] = 'N' OR [" & "Estatus" & "] = 'PS' )"
+                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND [" & "ClaveDepartamen" & "] = '" & CveDepto _
+                        & "' AND ( [" & "Estatus" & "] = 'N' OR [" & "Estatus" & "] = 'PS' )"
                 Else
-                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND [" & "ClaveDepartamen" & "] = " & CveDepto _
-                        & " AND ( [" & "Estatus" & "] <> 'N' AND [" & "Estatus" & "] <> 'PS' )"
+                    FilterInfo.FilterSelection = "[TipodeDocumento] = " & TipoDoc & " AND [" & "ClaveDepartamen" & "] = '" & CveDepto _
+                        & "' AND ( [" & "Estatus" & "] <> 'N' AND [" & "Estatus" & "] <> 'PS' )"
                 End If
 
                 Dim oFilterTipo As eBook.BusinessLayer.CLS_TemplateFilters_Detail = New eBook.BusinessLayer.CLS_TemplateFilters_Detail

@@ -151,7 +151,7 @@ Public Class CLS_BasicReportDAL
                                 ' The lookup requires status "N", document type ID_OC and
                                 ' Definitiva = 0. Quotes in the RFC are doubled because the value
                                 ' is placed inside a quoted filter string.
-                                XEXISTE_OC = CLS_RC_DAL.GetEntityObject(String.Format("{0}='{1}' and {2}='{3}' and {4}={5} and {6}={7}", "ClaveProveedor", Replace(infoProv.RFC, "'", "''"), "Estatus", "N", "TipodeDocumento", InfoDocConfig.ID_OC.ToString, "Definitiva", "0"))
+                                XEXISTE_OC = CLS_RC_DAL.GetEntityObject(String.Format("{0}='{1}' and {2}='{3}' and {4}={5} and {6}={7}", "ClaveProveedor", Replace(infoProv?.RFC, "'", "''"), "Estatus", "N", "TipodeDocumento", InfoDocConfig.ID_OC.ToString, "Definitiva", "0"))
 
                                 ' When an open order exists, the new lines are appended to it. Its
                                 ' existing header is kept, including DoctoOrigen, which still
@@ -360,9 +360,7 @@ Public Class CLS_BasicReportDAL
                             ' is quote-doubled.
                             DT_OwnerEnc_eProductEnc = SqlHelper.ExecuteDatatable(String.Format("select * from " & DT_OwnerEnc.Rows(0)("TAB_ENC").ToString().Trim() & " where num_doc > 0 and CLAVE = '{0}';", Replace(ItmRS.Codigo, "'", "''")), CONFIG.SystemConnectionString)
 
-                            ' The product variables are declared outside the loop. When no product
-                            ' row is found for a code, the values from the previous line stay in
-                            ' place and take part in the comparison and pricing below.
+                            Existencia = 0 : PrecioUnitario = 0 : Minimo = 0 : Maximo = 0 : Impuesto = 0 : IEPS = 0
                             If Not IsNothing(DT_OwnerEnc_eProductEnc) AndAlso DT_OwnerEnc_eProductEnc.Rows.Count > 0 Then
                                 If Not IsDBNull(DT_OwnerEnc_eProductEnc.Rows(0)("exis_teoru")) Then
                                     Existencia = DT_OwnerEnc_eProductEnc.Rows(0)("exis_teoru").ToString()
@@ -878,8 +876,8 @@ Public Class CLS_BasicReportDAL
                                             "EMISORNAME AS 'EMISOR RAZÓN SOCIAL', " & _
                                             "RECEPTORRFC AS 'RECEPTOR RFC', " & _
                                             "RECEPTORNAME AS 'RECEPTOR RAZÓN SOCIAL'," & _
-                                            "FOLIOSERIES AS 'FOLIO', " & _
-                                            "FOLIONUMBER AS 'SERIE', " & _
+                                            "FOLIOSERIES AS 'SERIE', " & _
+                                            "FOLIONUMBER AS 'FOLIO', " & _
                                             "UUID, " & _
                                             "'$'+(CONVERT(VARCHAR,CAST(TOTAL AS MONEY),1)) AS 'TOTAL', " & _
                                             "{1} AS 'ORDEN', {2} AS 'PEDIDO'" & _
@@ -1229,9 +1227,7 @@ Public Class CLS_BasicReportDAL
             Dim ReportBasicDAL As New CLS_BasicReportDAL
             ReportBasicDAL.ExecuteScript_SP_OCXFecha()
 
-            ' The arguments are positional. The final date @FTRO2 is passed first and the start
-            ' date @FTRO1 second, so the procedure receives the end date first.
-            strSQLStatement = String.Format("EXEC {0} {1},{2}", spOCXFecha, "@FTRO2", "@FTRO1")
+            strSQLStatement = String.Format("EXEC {0} {1},{2}", spOCXFecha, "@FTRO1", "@FTRO2")
             Dim UnflrepBAL As New CLS_ReportBAL
             Dim CLS_REPORT As CLS_ReportInfo
             CLS_REPORT = UnflrepBAL.GetReport(strName)

@@ -1,6 +1,6 @@
 Imports LORVAVEX.MINETRA.Satelites.ComprasCore.EntityObjects
-Imports LORVAVEX.EVRERA.GLOBAL
-Imports LORVAVEX.EVRERA.DataAccess
+Imports LORVAVEX.PROCNASA.GLOBAL
+Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK
 Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer

@@ -84,6 +84,7 @@ Public Const BookName As String = "COM_DocumentoGeneral"
                     headFields.Add(New CLS_FieldValues("DoctoOrigen", CStr(.DoctoOrigen), ModEnums.FieldType.Numerico))
                     headFields.Add(New CLS_FieldValues("Prioridad", .Prioridad, ModEnums.FieldType.Texto))
                     headFields.Add(New CLS_FieldValues("Definitiva", CStr(.Definitiva), ModEnums.FieldType.Booleano))
+                    headFields.Add(New CLS_FieldValues("FueFaltante", .FueFaltante, ModEnums.FieldType.Texto))
                     headFields.Add(New CLS_FieldValues("ClaveProveedSAP", .ClaveProveedSAP, ModEnums.FieldType.Entero))
                     headFields.Add(New CLS_FieldValues("CentroDeCosto", .CentroDeCosto, ModEnums.FieldType.Entero))
                     headFields.Add(New CLS_FieldValues("TotalOC", .TotalOC, ModEnums.FieldType.Numerico))

@@ -12,7 +12,7 @@ Namespace ComprasCore.DataLayer
 		''' It needs a non-Nothing entity whose Detalle can be enumerated. Any error is rethrown
 		''' with this method's name in front of the message.
 		''' </summary>
-		Public Function Update(ByVal EntityObject As CLS_DocumentoGeneralInfo) As Integer
+		Public Overloads Function Update(ByVal EntityObject As CLS_DocumentoGeneralInfo) As Integer
 			Try
 				If EntityObject IsNot Nothing Then
 

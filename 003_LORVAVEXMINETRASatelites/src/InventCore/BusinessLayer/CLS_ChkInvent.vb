@@ -1150,13 +1150,13 @@ Public Class CLS_ChkInvent
 				Dim m11_11_1 As Integer = bal_Menu.CreateMenuItem(m11_1, "Configuración Básica", "", m_AssemblyCodeComp) 'Creando Menu Configuración Básica
 				' Each SUBSET option reads .Id from a lookup by code. A code that was never
 				' created makes this line throw, which stops the check.
-				bal_Menu.CreateMenuOption(m11_11_1, "Datos generales", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_Config_General").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Configuración General
+				bal_Menu.CreateMenuOption(m11_11_1, "Datos generales", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_Config_General").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Configuración General
 				bal_Menu.CreateMenuOption(m11_11_1, "Catálogo de Proveedores", "", "INTEGRADOR", integrador.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyNameComp, "") ''Opcion de Catálogo de Proveedores
 				bal_Menu.CreateMenuOption(m11_11_1, "Catálogo de artículos", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-ARTICULOS").Id, Nothing, "", m_AssemblyCodeComp, "") '''Catalogo de articulos
 
 				Dim m11_12_1 As Integer = bal_Menu.CreateMenuItem(m11_1, "Configuración Avanzada", "", m_AssemblyCodeComp) 'Creando Menu Configuración Avanzada
-				bal_Menu.CreateMenuOption(m11_12_1, "Tipo de Documento", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_TipoDocumento").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Tipo de Documento
-				bal_Menu.CreateMenuOption(m11_12_1, "Estatus Documento", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_Estatus").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Estatus del documento
+				bal_Menu.CreateMenuOption(m11_12_1, "Tipo de Documento", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_TipoDocumento").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Tipo de Documento
+				bal_Menu.CreateMenuOption(m11_12_1, "Estatus Documento", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_Estatus").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Estatus del documento
 				bal_Menu.CreateMenuOption(m11_12_1, "Lista de Precios Compra", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_ListaPrecios").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de lista de Precios Compra
 				bal_Menu.CreateMenuOption(m11_12_1, "Prioridades de Documento", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_Prioridad").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de prioridad
 

@@ -1120,6 +1120,7 @@ Namespace InventCore.BusinessLayer
                     m_SubsetInfo.SourceId = _bookid
                     m_SubsetInfo.SourceType = CLS_SubsetInfo.eSubSetSourceType.Book
                     m_SubsetInfo.Title = "Documento General"
+                    m_SubsetInfo.Processes = _processArr
                     m_SubsetInfo.Id = _subSet.Save(m_SubsetInfo)
                     Return m_SubsetInfo
                 End If

@@ -285,7 +285,7 @@ Public Class CLS_EstatusBAL
 
     ''' <summary>
     ''' Runs only when the TipoAlmacen setting of configuration record Num_Doc = 1 equals 1. The
-    ''' department with this Num_Doc is then pushed to the system database of every project that a
+    ''' status with this Num_Doc is then pushed to the system database of every project that a
     ''' warehouse row names. Returns 0 on every path that completes; a failure comes back as an
     ''' exception carrying the prefixed message.
     ''' </summary>
@@ -296,7 +296,7 @@ Public Class CLS_EstatusBAL
             Dim TipoAlm As Double = CDbl(oConfigBAL.GetEntityObject("Num_Doc = 1").TipoAlmacen)
             If TipoAlm = 1 Then
 
-                Dim oDepaDAL As New CLS_DepartamentoDAL
+                Dim oDepaDAL As New CLS_EstatusDAL
                 Dim oAlmDAL As New CLS_AlmacenDAL
                 Dim oProjBAL As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
                 Dim oProjectLS As List(Of CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo) = oProjBAL.DeserializeProjects
@@ -305,15 +305,15 @@ Public Class CLS_EstatusBAL
                     Dim IdProyecto As Integer = CInt(dr.Item("ProyectoID"))
                     Dim oConnSE As PROCNASA.BusinessLayer.CLS_Config99
 
-                    ' A project named by several warehouse rows receives the department once per
+                    ' A project named by several warehouse rows receives the status once per
                     ' row. Warehouses whose ProyectoID matches no deserialized project are
                     ' skipped.
                     For Each proyObj As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo In oProjectLS
                         If proyObj.Id = IdProyecto Then
                             oConnSE = oProjBAL.GetConnectionStringsObject(proyObj)
 
-                            Dim oDepa As CLS_DepartamentoInfo = oDepaDAL.GetEntityObject(Num_Doc)
-                            ' A missing department is skipped without error.
+                            Dim oDepa As CLS_EstatusInfo = oDepaDAL.GetEntityObject(Num_Doc)
+                            ' A missing status is skipped without error.
                             If Not oDepa Is Nothing Then
                                 oDepaDAL.Replicate(oDepa, oConnSE.SystemConnectionString)
                             End If

@@ -284,8 +284,8 @@ Public Class CLS_SiNoBAL
 
         Try
 
-            Dim emp As CLS_DepartamentoInfo
-            Dim deptoDal As New CLS_DepartamentoDAL
+            Dim emp As CLS_SiNoInfo
+            Dim deptoDal As New CLS_SiNoDAL
 
             Dim Almacen As New CLS_AlmacenDAL
 

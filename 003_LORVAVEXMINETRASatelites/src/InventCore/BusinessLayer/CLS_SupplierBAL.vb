@@ -45,7 +45,7 @@ Namespace InventCore.BusinessLayer
 
         Public Function GetSupplierXRFC(ByVal RFC As String) As CLS_SupplierInfo
             Dim objSupplierDAO As New CLS_SupplierDAL()
-            Return objSupplierDAO.GetEntityObject(RFC)
+            Return objSupplierDAO.GetEntityObjectXRFC(RFC)
         End Function
 
 

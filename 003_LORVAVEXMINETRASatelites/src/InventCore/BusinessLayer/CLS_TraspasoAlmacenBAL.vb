@@ -396,7 +396,7 @@ Public Class CLS_TraspasoAlmacenBAL
     Function GetFilter_Estatus(ByVal BookId As Integer, ByVal Estatus As Integer) As Integer
         Try
             Dim ftroColl As New eBook.BusinessLayer.InternalBooks.CLS_TemplateFilters
-            ftroColl.FilterDescription = "Salida por Traspaso Activos: " & Estatus.ToString & " Book: " & BookId.ToString
+            ftroColl.FilterDescription = "Salida por Traspaso : " & Estatus.ToString & " Book: " & BookId.ToString
 
             Dim lista As List(Of eBook.BusinessLayer.InternalBooks.CLS_TemplateFilters) = eBook.BusinessLayer.InternalBooks.CLS_TemplateFilters.FindBy(ftroColl)
             If lista IsNot Nothing AndAlso lista.Count > 0 Then

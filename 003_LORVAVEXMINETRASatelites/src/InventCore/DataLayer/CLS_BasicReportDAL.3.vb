@@ -399,7 +399,7 @@ Namespace InventCore.DataLayer
                     .FilterPrompt = "Fecha Inicial"
                     .FieldType = "FECHA"
                     ' The prompt is pre-filled with the start of the month.
-                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnviromentVariable.StartOfMonth
+                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnvironmentVariable.StartOfMonth
                     .CompareOperator = "="
                 End With
                 oQuestionLst.Add(oQuestion2)
@@ -409,7 +409,7 @@ Namespace InventCore.DataLayer
                     .FilterName = "@FHAFIN"
                     .FilterPrompt = "Fecha Final"
                     .FieldType = "FECHA"
-                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnviromentVariable.StartOfMonth
+                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnvironmentVariable.StartOfMonth
                     .CompareOperator = "="
                 End With
                 oQuestionLst.Add(oQuestion3)
@@ -547,8 +547,8 @@ Namespace InventCore.DataLayer
 
 
                 'Create the report statement
-                Dim lsSQL As String = String.Format("EXEC {0} {1},{2},{3}", DataLayer.CLS_BasicReportDAL.spExistenciaFinal, _
-                "@FHA", "@GRP", "@ORDENARX")
+                Dim lsSQL As String = String.Format("EXEC {0} {1},{2},{3},{4},{5}", DataLayer.CLS_BasicReportDAL.spExistenciaFinal, _
+                "@FHA", "@GRP", "@SHOWENCERO", "@SHOWGRUPOS", "@ORDENARX")
 
 
                 Dim oRptBus As New eBook.BusinessLayer.CLS_ReportBAL
@@ -571,7 +571,7 @@ Namespace InventCore.DataLayer
                     .FilterPrompt = "Fecha de Corte"
                     .FieldType = "FECHA"
                     ' The cut-off date is pre-filled with the start of the month.
-                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnviromentVariable.StartOfMonth
+                    .EnvironmentVariable = eBook.EntityObjects.CLS_ReportQuestionInfo.eEnvironmentVariable.StartOfMonth
                     .CompareOperator = "="
                 End With
                 oQuestionLst.Add(oQuestion1)

@@ -435,7 +435,7 @@ Namespace InventCore.DataLayer
                     .FilterName = "@FHAINI",
                     .FilterPrompt = "Fecha Inicial",
                     .FieldType = "FECHA",
-                    .EnvironmentVariable = CLS_ReportQuestionInfo.EnvirontmentVariableENUM.FechaActual,
+                    .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.FechaActual,
                     .CompareOperator = "="
                 }
                 rptQuestionLst.Add(rptInfoQuestn1)
@@ -444,7 +444,7 @@ Namespace InventCore.DataLayer
                     .FilterName = "@FHAFIN",
                     .FilterPrompt = "Fecha Final",
                     .FieldType = "FECHA",
-                    .EnvironmentVariable = CLS_ReportQuestionInfo.EnvirontmentVariableENUM.FechaActual,
+                    .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.FechaActual,
                     .CompareOperator = "="
                 }
                 rptQuestionLst.Add(rptInfoQuestn2)

@@ -375,10 +375,9 @@ Partial Public Class CLS_BasicReportDAL
                 .ExecuteScript_SP_CostoArtXDeptoXGrupoDet()
             End With
 
-            ' The detailed variant calls the same procedure as the summary report,
-            ' spCostoArtXDeptoXGrupo, with @DET inserted between @ORDENARX and @SINMOV. Arguments
-            ' are positional, so this order must follow the procedure's parameter list.
-            Dim Sql As String = String.Format("EXEC {0} {1},{2},{3},{4},{5},{6},{7}", spCostoArtXDeptoXGrupo, _
+            ' The detailed variant runs its own procedure, with @DET inserted between @ORDENARX and
+            ' @SINMOV. Arguments are positional, so this order must follow the procedure's parameter list.
+            Dim Sql As String = String.Format("EXEC {0} {1},{2},{3},{4},{5},{6},{7}", spCostoArtXDeptoXGrupoDet, _
                                               "@FHAINI", "@FHAFIN", "@DEP", "@GRP", "@ORDENARX", "@DET", "@SINMOV")
 
             '--------------------------

@@ -1,4 +1,3 @@
-Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
@@ -103,9 +102,7 @@ Namespace InventCore.DataLayer
                     .FilterName = "@RFC"
                     .FilterPrompt = "RFC de Proveedor"
                     .FieldType = "TEXTO"
-                    ' GetSupplierHelpConfiguration is called on the class itself, while the other
-                    ' help lookups go through a new instance.
-                    .HelpId = CLS_SupplierBAL.GetSupplierHelpConfiguration
+                    .HelpId = rpBAL.GetSupplierHelpConfiguration
                     .CompareOperator = "="
                 End With
                 rptIQuest.Add(filterRFC)
@@ -281,7 +278,7 @@ Namespace InventCore.DataLayer
                     .FilterName = "@CVEPROV"
                     .FilterPrompt = "RFC de Proveedor"
                     .FieldType = "TEXTO"
-                    .HelpId = CLS_SupplierBAL.GetSupplierHelpConfiguration
+                    .HelpId = rpBAL.GetSupplierHelpConfiguration
                     .CompareOperator = "="
                 End With
                 rptIQuest.Add(filterRFC)

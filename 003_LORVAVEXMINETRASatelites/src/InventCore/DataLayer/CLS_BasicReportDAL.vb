@@ -200,7 +200,7 @@ Namespace InventCore.DataLayer
 
         ''' <summary>
         ''' Reinstalls the entry voucher procedure with the product and supplier header table names
-        ''' substituted.
+        ''' and the INV_Invsae15 table name substituted.
         ''' </summary>
         Private Sub ExecuteScript_SP_GeneraPolizaEntrada()
             Try
@@ -217,7 +217,7 @@ Namespace InventCore.DataLayer
                     CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName("INV_Invsae15", [GLOBAL].CONFIG.SystemConnectionString)
                 Dim CommandText_1 As String = _
                     CommandText.Replace("EPRODUCTENC", eProductTableName).
-                    Replace("ESUPPLIERENC", eSupplierTableName)
+                    Replace("ESUPPLIERENC", eSupplierTableName).Replace("INV_INVSAE15ENC", eInvsae15TableName)
                 SqlHelper.ExecuteNonQuery(CommandText_1, [GLOBAL].CONFIG.SystemConnectionString, _Timeout)
 
             Catch ex As Exception
@@ -229,8 +229,8 @@ Namespace InventCore.DataLayer
         End Sub
 
         ''' <summary>
-        ''' Reinstalls the exit voucher procedure with the product header table name and the
-        ''' INV_Invsas16 table name substituted.
+        ''' Reinstalls the exit voucher procedure with the product and supplier header table names and
+        ''' the INV_Invsas16 table name substituted.
         ''' </summary>
         Private Sub ExecuteScript_SP_GeneraPolizaSalida()
             Try
@@ -249,7 +249,7 @@ Namespace InventCore.DataLayer
                 ' above is INV_Invsas16.
                 Dim CommandText_1 As String = _
                     CommandText.Replace("EPRODUCTENC", eProductTableName).
-                    Replace("INV_INVSAS16ENC", eInsva16TableName)
+                    Replace("INV_INVSAS16ENC", eInsva16TableName).Replace("ESUPPLIERENC", eSupplierTableName)
                 SqlHelper.ExecuteNonQuery(CommandText_1, [GLOBAL].CONFIG.SystemConnectionString)
             Catch ex As Exception
                 Dim errMsg As String = _

@@ -57,6 +57,7 @@ Public Class CLS_GrupoArticuloDAL
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 With GrupoArticuloInfo
                     .Id = dt.Rows(0).Item("num_doc")
+                    .Tipo = IIf(IsDBNull(dt.Rows(0).Item("Tipo")), 0, dt.Rows(0).Item("Tipo"))
                     .Clave = dt.Rows(0).Item("Clave")
                     .Descripcion = dt.Rows(0).Item("Descripcion")
                     ' A NULL account key reads as 0. The update methods write the property back as

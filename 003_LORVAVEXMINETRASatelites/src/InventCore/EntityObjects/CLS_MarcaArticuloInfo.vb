@@ -1,0 +1,51 @@
+Namespace InventCore.EntityObjects
+
+    ''' <summary>
+    ''' One article brand of the INV_Marcas book.
+    ''' </summary>
+    Public Class CLS_MarcaArticuloInfo
+
+#Region "Attributes"
+        Private m_Id As Integer
+        Private m_Clave As String
+        Private m_Nombre As String
+#End Region
+
+#Region "Constructors"
+        Public Sub New()
+            'Empty implementation
+        End Sub
+#End Region
+
+#Region "Properties"
+        Public Property Id() As Integer
+            Get
+                Return m_Id
+            End Get
+            Set(ByVal Value As Integer)
+                m_Id = Value
+            End Set
+        End Property
+
+        Public Property Clave() As String
+            Get
+                Return m_Clave
+            End Get
+            Set(ByVal Value As String)
+                m_Clave = Value
+            End Set
+        End Property
+
+        Public Property Nombre() As String
+            Get
+                Return m_Nombre
+            End Get
+            Set(ByVal Value As String)
+                m_Nombre = Value
+            End Set
+        End Property
+#End Region
+
+    End Class
+
+End Namespace

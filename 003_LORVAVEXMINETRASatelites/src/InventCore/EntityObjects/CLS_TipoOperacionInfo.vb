@@ -1,0 +1,51 @@
+Namespace InventCore.EntityObjects
+
+    ''' <summary>
+    ''' One operation type of the INV_TipoOperacion book, with its third-party type.
+    ''' </summary>
+    Public Class CLS_TipoOperacionInfo
+
+#Region "Attributes"
+        Private m_Id As Integer
+        Private m_Descripcion As String
+        Private m_TipoTercero As Integer
+#End Region
+
+#Region "Constructors"
+        Public Sub New()
+            'Empty implementation
+        End Sub
+#End Region
+
+#Region "Properties"
+        Public Property Id() As Integer
+            Get
+                Return m_Id
+            End Get
+            Set(ByVal Value As Integer)
+                m_Id = Value
+            End Set
+        End Property
+
+        Public Property Descripcion() As String
+            Get
+                Return m_Descripcion
+            End Get
+            Set(ByVal Value As String)
+                m_Descripcion = Value
+            End Set
+        End Property
+
+        Public Property TipoTercero() As Integer
+            Get
+                Return m_TipoTercero
+            End Get
+            Set(ByVal Value As Integer)
+                m_TipoTercero = Value
+            End Set
+        End Property
+#End Region
+
+    End Class
+
+End Namespace
