@@ -497,7 +497,7 @@ Namespace ComprasCore.BusinessLayer
                 ' CaseSensitive, DataTable.Select compares case-insensitively. The "ComprasNet"
                 ' description inserted below therefore still matches 'ComprasNET' on the next run,
                 ' and the ribbon is not built twice.
-                Dim dataRows As DataRow() = dt.Select(String.Format("Description = 'ComprasNET' or ProgramCode = '{0}'", My.Resources.ProgramCode))
+                Dim dataRows As DataRow() = dt.Select(String.Format("Description = 'ComprasNET' or ProgramCode = '{0}'", My.Resources.ProgramCodeCompras))
                 If dataRows.Length <= 0 Then
                     'Padre
                     Dim CEDICOM As New Estuder.EntityObjects.CLS_RibbonConfigurationInfo
@@ -505,7 +505,7 @@ Namespace ComprasCore.BusinessLayer
                     CEDICOM.ParentId = 0
                     CEDICOM.Order = 0
                     CEDICOM.ItemType = 0
-                    CEDICOM.ProgramCode = My.Resources.ProgramCode
+                    CEDICOM.ProgramCode = My.Resources.ProgramCodeCompras
                     ' The root ribbon item's id becomes the parent of the two groups. The option
                     ' entries below hang from the group ids, not from the root.
                     Dim idCompras As Integer = clsRibb.InsertParent(CEDICOM)
@@ -515,14 +515,14 @@ Namespace ComprasCore.BusinessLayer
                     ent.ParentId = idCompras
                     ent.Order = 0
                     ent.ItemType = 1
-                    ent.ProgramCode = My.Resources.ProgramCode
+                    ent.ProgramCode = My.Resources.ProgramCodeCompras
                     Dim idReq As Integer = clsRibb.InsertParent(ent)
                     ent = New Estuder.EntityObjects.CLS_RibbonConfigurationInfo
                     ent.Descripcion = "Ordenes de Compras"
                     ent.ParentId = idCompras
                     ent.Order = 0
                     ent.ItemType = 1
-                    ent.ProgramCode = My.Resources.ProgramCode
+                    ent.ProgramCode = My.Resources.ProgramCodeCompras
                     Dim idOCompras As Integer = clsRibb.InsertParent(ent)
 
                     Dim lstRequisiciones As New List(Of String)
@@ -550,7 +550,7 @@ Namespace ComprasCore.BusinessLayer
                         ent.MenuOptionId = id
                         ent.Order = 0
                         ent.ParentId = idReq
-                        ent.ProgramCode = My.Resources.ProgramCode
+                        ent.ProgramCode = My.Resources.ProgramCodeCompras
                         clsRibb.InsertChild(ent)
                     Next
 
@@ -573,7 +573,7 @@ Namespace ComprasCore.BusinessLayer
                         ent.MenuOptionId = id
                         ent.Order = 0
                         ent.ParentId = idOCompras
-                        ent.ProgramCode = My.Resources.ProgramCode
+                        ent.ProgramCode = My.Resources.ProgramCodeCompras
                         clsRibb.InsertChild(ent)
                     Next
                     idCompras = m_total
