@@ -109,6 +109,7 @@ Partial Class xINC01001
         '
         Me.grdAlmacenes.AllowUserToAddRows = False
         Me.grdAlmacenes.AllowUserToDeleteRows = False
+        Me.grdAlmacenes.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.grdAlmacenes.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.grdAlmacenes.Location = New System.Drawing.Point(0, 96)
         Me.grdAlmacenes.MultiSelect = False

@@ -145,7 +145,7 @@ Public Class xINP04001
                     Dim oProyecto As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo = proxy.GetProject(ConfigGeneralInvent.IdProyectoCompras)
                     'Conectar con la base de datos que corresponde al proyecto de compras
                     Dim dbConString As String = SqlHelper.BuildSQLConnectionString(oProyecto.EbookServer, oProyecto.EbookUser, oProyecto.EbookPassword, oProyecto.EbookDatabase)
-                    Dim TableNameCompras As String = New CLS_Book().GetBook("COM_DOCUMENTOGENERAL").HeaderTableName
+                    Dim TableNameCompras As String = CoreFoundation.eBook.DataLayer.Functions.GetHeaderTableName("COM_DOCUMENTOGENERAL", dbConString)
                     ' The table name is not used again. It only decides whether the ComprasNET
                     ' message below is shown.
                     If TableNameCompras <> "" AndAlso TableNameCompras <> String.Empty Then

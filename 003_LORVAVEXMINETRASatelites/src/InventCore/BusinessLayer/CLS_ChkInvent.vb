@@ -763,6 +763,8 @@ Public Class CLS_ChkInvent
 	Private Sub InsertaReportsDefault()
 		Dim bal_DocumentoGeneral As New CLS_BasicReportBAL
 		bal_DocumentoGeneral.CreateBasicReports()
+		Dim bal_ReportesCompras As New Satelites.ComprasCore.BusinessLayer.CLS_BasicReportBAL
+		bal_ReportesCompras.CreateBasicReports()
 	End Sub
 
 	''' <summary>

@@ -38,15 +38,17 @@ Namespace LORVAVEX.HostStandIn
             End Get
         End Property
 
-        ''' <summary>Creates each named host table once per process when it is missing.</summary>
+        ''' <summary>Creates each named host table once per process and database when it is missing.</summary>
         Public Sub Ensure(ByVal ParamArray TableNames() As String)
+            Dim cs As String = ConnString
             For Each t As String In TableNames
+                Dim key As String = cs & "|" & t
                 SyncLock m_Lock
-                    If m_Created.Contains(t) Then Continue For
+                    If m_Created.Contains(key) Then Continue For
                 End SyncLock
-                SqlHelper.ExecuteNonQuery(String.Format("CREATE TABLE IF NOT EXISTS {0} (id INT AUTO_INCREMENT PRIMARY KEY, {1})", t, m_Tables(t)), ConnString)
+                SqlHelper.ExecuteNonQuery(String.Format("CREATE TABLE IF NOT EXISTS {0} (id INT AUTO_INCREMENT PRIMARY KEY, {1})", t, m_Tables(t)), cs)
                 SyncLock m_Lock
-                    m_Created.Add(t)
+                    m_Created.Add(key)
                 End SyncLock
             Next
         End Sub

@@ -10,7 +10,6 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
     Public Class CLS_TabEstInfo
 
         Public Enum eStatus
-            Inactivo = 0
             Activo = 1
             Active = 1
         End Enum

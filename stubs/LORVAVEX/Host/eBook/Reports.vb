@@ -34,7 +34,6 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 
         ''' <summary>Where an unanswered question's value comes from (1 the user's login, 3 today's date).</summary>
         Public Enum eEnvironmentVariable
-            Ninguna = 0
             Usuario = 1
             FechaActual = 3
             StartOfMonth = 4
