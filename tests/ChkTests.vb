@@ -22,12 +22,7 @@ Public Class ChkTests
 
     <Fact>
     Public Sub SecondChkAddsNoDuplicates()
-        Const counts = "SELECT CONCAT_WS(',', (SELECT COUNT(*) FROM dbconf_bloq), (SELECT COUNT(*) FROM dbtemplate_fields), " &
-            "(SELECT COUNT(*) FROM dbmenu), (SELECT COUNT(*) FROM dbribbon), (SELECT COUNT(*) FROM dbreports), (SELECT COUNT(*) FROM dbsubsets), " &
-            "(SELECT COUNT(*) FROM dbtab_est), (SELECT COUNT(*) FROM dbalertas), (SELECT COUNT(*) FROM dbtemplate_filters), (SELECT COUNT(*) FROM INV_DepartamentosENC))"
-        Dim before = ModuleDatabase.Scalar(counts)
-        Assert.Contains("Proceso de verificación terminado correctamente.", ModuleDatabase.RunOption("CHK"))
-        Assert.Contains("Proceso de verificación terminado correctamente.", ModuleDatabase.RunOption("CHKCOM"))
-        Assert.Equal(before, ModuleDatabase.Scalar(counts))
+        Assert.Equal(2, Db.SecondRunMessages.FindAll(Function(m) m = "Proceso de verificación terminado correctamente.").Count)
+        Assert.Equal(Db.Registered, Db.RegisteredAgain)
     End Sub
 End Class

@@ -164,6 +164,9 @@ Public Class DocumentJobsTests
     Public Sub TraspasoWritesTheExitHereTheEntryInTheWarehouseAndClosesTheTransfer()
         Entrada("T2TA", 10, 2, "T2TB", 6, 3)
         FechaAlmacen(0)
+        ' The warehouse already has T2TA, with a stock the recalculation must put right.
+        Call New CLS_eProductDAL().Insert(New CLS_ProductInfo With {.Code = "T2TA"}, AlmConnection)
+        Alm("UPDATE eProductENC SET Exis_TeorU = 100 WHERE Clave = 'T2TA'")
         Dim id = Traspaso("T2TA", "T2TB")
         Dim shown = ModuleDatabase.RunOption("TRASPASO", id.ToString)
         Assert.StartsWith("Se generon documentos de traspaso Salida", Assert.Single(shown))
@@ -204,6 +207,7 @@ Public Class DocumentJobsTests
             count.Detalle.Add(New CLS_InventarioFisicoDETInfo With {.Articulo = l.A, .Descripcion = l.A, .Existencia = l.E, .Unidades = l.U, .Diferencia = l.U - l.E, .PrecioPromedio = l.P})
         Next
         Dim id = New CLS_InventarioFisicoBAL().Save(count)
+        Exec(ModuleDatabase.Connection, "UPDATE eProductENC SET Exis_TeorU = 0 WHERE Clave = 'T2PC'")
         Assert.StartsWith("Se generon documentos de Salida", Assert.Single(ModuleDatabase.RunOption("POLIZAAJUSTE", id.ToString)))
         Assert.Equal("T2PA=3", ModuleDatabase.Scalar(Lineas, 10, id))
         Assert.Equal("T2PB=3", ModuleDatabase.Scalar(Lineas, 9, id))

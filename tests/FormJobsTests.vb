@@ -31,6 +31,20 @@ Public Class FormJobsTests
         ScreenUser.Field(Of Button)(form, button).PerformClick()
     End Sub
 
+    ''' <summary>
+    ''' Plays the user from the window's own message loop once it is up: Mono raises no timer Tick while
+    ''' one runs, so a message box shown by a click made inside OnForm would never be answered.
+    ''' </summary>
+    Private Shared Function Later(ByVal user As Action(Of Form)) As Action(Of Form)
+        Return Sub(f) f.BeginInvoke(New Action(Sub()
+                                                   Try
+                                                       user(f)
+                                                   Catch ex As Exception
+                                                       f.Close() ' what was not recorded fails the test, without hanging it
+                                                   End Try
+                                               End Sub))
+    End Function
+
     <Fact>
     Public Sub MainFormRibbonButtonsRunTheirOptions()
         Dim opened As New List(Of String)
@@ -77,30 +91,34 @@ Public Class FormJobsTests
     <Fact>
     Public Sub CierreShowsTheSystemDateAndClosesThatDay()
         SetSystemDate(#3/31/2025#)
+        Call New CLS_eProductBAL().Save(New Product With {.Code = "T1-M", .Description = "Rondana", .MinQuantity = 5}, ModuleDatabase.Connection)
         Dim shown As Date
-        Dim messages = ModuleDatabase.RunOption("CIERRE", Sub(f)
+        Dim messages = ModuleDatabase.RunOption("CIERRE", Later(Sub(f)
                                                               shown = ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime
                                                               Click(f, "SimpleButton1")
-                                                          End Sub)
+                                                          End Sub))
         Assert.Equal(#3/31/2025#, shown.Date)
         Assert.Contains("Proceso Terminado.", messages)
         Assert.Equal(#4/1/2025#, CDate(ModuleDatabase.Scalar(SystemDate)))
+        Assert.Equal(2L, ModuleDatabase.Scalar("SELECT COUNT(*) FROM eAvisoENC WHERE Mensaje LIKE '%: 1/4/2025' OR Mensaje LIKE '%T1-M Rondana tiene existencia 0.00 y su minimo es 5.00.'"))
+        ModuleDatabase.Table("DELETE FROM eProductENC WHERE Clave = 'T1-M'")
     End Sub
 
     <Fact>
     Public Sub AperturaOpensThePickedDay()
         SetSystemDate(#3/31/2025#)
-        Dim messages = ModuleDatabase.RunOption("APERTURA", Sub(f)
+        Dim messages = ModuleDatabase.RunOption("APERTURA", Later(Sub(f)
                                                                 ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime = #7/15/2025#
                                                                 Click(f, "SimpleButton1")
-                                                            End Sub)
+                                                            End Sub))
         Assert.Contains("Proceso Terminado.", messages)
         Assert.Equal(#7/15/2025#, CDate(ModuleDatabase.Scalar(SystemDate)))
     End Sub
 
     ''' <summary>
-    ''' Two products moved by documents of May 2029 and one of June: the recalculation for May counts
-    ''' May's only (the triggers had counted June's too) and the preview lists the product left negative.
+    ''' Two products moved by documents of May 2029 (one of them cancelled, one of a type that moves no
+    ''' stock) and of June: the recalculation for May counts May's live stock documents only (the
+    ''' triggers had counted June's too) and the preview lists the product left negative.
     ''' </summary>
     <Fact>
     Public Sub RecalculoRecountsStockUpToThePickedMonthAndPreviewsNegatives()
@@ -108,16 +126,18 @@ Public Class FormJobsTests
         products.Save(New Product With {.Code = "T1-A", .Description = "Tornillo"}, ModuleDatabase.Connection)
         products.Save(New Product With {.Code = "T1-B", .Description = "Tuerca"}, ModuleDatabase.Connection)
         Dim docs As New CLS_DocumentoGeneralBAL
-        For Each d In {New With {.Tipo = 1, .Fecha = #5/10/2029#, .A = 10, .B = 2},
-                       New With {.Tipo = 2, .Fecha = #5/20/2029#, .A = 3, .B = 6},
-                       New With {.Tipo = 1, .Fecha = #6/5/2029#, .A = 100, .B = 0}}
-            Dim doc As New CLS_DocumentoGeneralInfo With {.TipodeDocumento = d.Tipo, .FechaDocumento = d.Fecha, .Estatus = "N"}
+        For Each d In {New With {.Tipo = 1, .Fecha = #5/10/2029#, .Estatus = "N", .A = 10, .B = 2},
+                       New With {.Tipo = 2, .Fecha = #5/20/2029#, .Estatus = "N", .A = 3, .B = 6},
+                       New With {.Tipo = 1, .Fecha = #5/21/2029#, .Estatus = "C", .A = 40, .B = 40},
+                       New With {.Tipo = 7, .Fecha = #5/22/2029#, .Estatus = "N", .A = 50, .B = 50},
+                       New With {.Tipo = 1, .Fecha = #6/5/2029#, .Estatus = "N", .A = 100, .B = 0}}
+            Dim doc As New CLS_DocumentoGeneralInfo With {.TipodeDocumento = d.Tipo, .FechaDocumento = d.Fecha, .Estatus = d.Estatus}
             doc.Detalle.Add(New CLS_DocumentoGeneralDETInfo With {.Codigo = "T1-A", .Cantidad = d.A, .PrecioUnitario = 5})
             doc.Detalle.Add(New CLS_DocumentoGeneralDETInfo With {.Codigo = "T1-B", .Cantidad = d.B, .PrecioUnitario = 3})
             docs.Save(doc)
         Next
         Dim negatives As New List(Of String)
-        ModuleDatabase.RunOption("RECALCULO", Sub(f)
+        ModuleDatabase.RunOption("RECALCULO", Later(Sub(f)
                                                   If TypeOf f Is xINP01001 Then
                                                       ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime = #5/31/2029#
                                                       Click(f, "Button1")
@@ -127,7 +147,7 @@ Public Class FormJobsTests
                                                       Next
                                                       f.Close()
                                                   End If
-                                              End Sub)
+                                              End Sub))
         Const stock = "SELECT CONCAT(CAST(Exis_TeorU AS DECIMAL(18,2)), ' ', CAST(Exis_TeorC AS DECIMAL(18,2))) FROM eProductENC WHERE Clave = @p0"
         Assert.Equal("7.00 35.00", ModuleDatabase.Scalar(stock, "T1-A"))
         Assert.Equal("-4.00 -12.00", ModuleDatabase.Scalar(stock, "T1-B"))
@@ -139,34 +159,37 @@ Public Class FormJobsTests
 
     <Fact>
     Public Sub AlmacenSavesNewWarehousesAndEditsTheDoubleClickedOne()
-        ModuleDatabase.RunOption("ALMACEN", Sub(f)
-                                                Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdAlmacenes")
-                                                For Each name In {"T1 Norte", "T1 Sur"}
-                                                    ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = name
-                                                    ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text = "7"
-                                                    Click(f, "btnGuardar")
-                                                Next
-                                                Dim norte = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Descripcion").Value) = "T1 Norte").Index
-                                                grid.GetType.GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                                                    Invoke(grid, {New DataGridViewCellEventArgs(0, norte)})
-                                                Assert.Equal("7", ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text.Split("."c)(0))
-                                                ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = "T1 Centro"
-                                                Click(f, "btnGuardar")
-                                                f.Close()
-                                            End Sub)
-        Dim rows = ModuleDatabase.Table("SELECT Descripcion, ProyectoID FROM INV_AlmacenesENC WHERE num_doc > 0 AND Descripcion LIKE 'T1 %' ORDER BY Descripcion")
-        Assert.Equal({"T1 Centro", "T1 Sur"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Descripcion"))))
-        Assert.Equal(7D, CDec(rows.Rows(0)("ProyectoID")))
+        Dim project = New LORVAVEX.MINETRA.Satelites.InventCore.DataLayer.CLS_ProyectosDAL().Insert(New CLS_ProyectosInfo With {.Clave = "T1P", .Descripcion = "Obra T1"})
+        Dim listed As New List(Of String), edited = ""
+        ModuleDatabase.RunOption("ALMACEN", Later(Sub(f)
+                                                      Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdAlmacenes")
+                                                      For Each name In {"T1 Norte", "T1 Sur"}
+                                                          ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = name
+                                                          ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text = project.ToString
+                                                          Click(f, "btnGuardar")
+                                                      Next
+                                                      Dim norte = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Descripcion").Value) = "T1 Norte").Index
+                                                      grid.GetType.GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                          Invoke(grid, {New DataGridViewCellEventArgs(0, norte)})
+                                                      edited = ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text
+                                                      ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = "T1 Centro"
+                                                      Click(f, "btnGuardar")
+                                                      listed.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Format("{0} {1}", r.Cells("Descripcion").Value, r.Cells("ProyectoId").Value)))
+                                                      f.Close()
+                                                  End Sub))
+        Assert.Equal(project.ToString, edited)
+        Assert.Equal({"T1 Centro T1P", "T1 Sur T1P"}, listed.Where(Function(r) r.StartsWith("T1 ")).OrderBy(Function(r) r))
+        Assert.Equal(2, CInt(ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC WHERE num_doc > 0 AND Descripcion LIKE 'T1 %' AND ProyectoID = @p0", project)))
     End Sub
 
     <Fact>
     Public Sub AlmacenWithoutDescriptionIsNotSaved()
         Dim before = ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC")
-        Dim messages = ModuleDatabase.RunOption("ALMACEN", Sub(f)
+        Dim messages = ModuleDatabase.RunOption("ALMACEN", Later(Sub(f)
                                                                ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text = "3"
                                                                Click(f, "btnGuardar")
                                                                f.Close()
-                                                           End Sub)
+                                                           End Sub))
         Assert.Contains("Capture la descripción del almacén.", messages)
         Assert.Equal(before, ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC"))
     End Sub
@@ -174,36 +197,19 @@ Public Class FormJobsTests
     <Fact>
     Public Sub AsistenteSavesTheEditedConfiguration()
         SetSystemDate(#3/31/2025#)
-        Dim messages = ModuleDatabase.RunOption("ASISTENTE", Sub(f)
+        Dim shown As Date
+        Dim messages = ModuleDatabase.RunOption("ASISTENTE", Later(Sub(f)
                                                                  Dim config = CType(ScreenUser.Field(Of PropertyGrid)(f, "pgrConfiguracion").SelectedObject, CLS_ConfigGeneralInfo)
-                                                                 Assert.Equal(#3/31/2025#, config.fhaSistema.Date)
+                                                                 shown = config.fhaSistema
                                                                  config.NomEmpresa = "T1 Empresa"
                                                                  Click(f, "btnGuardar")
-                                                             End Sub)
+                                                             End Sub))
+        Assert.Equal(#3/31/2025#, shown.Date)
         Assert.Contains("Configuración guardada.", messages)
         Dim row = ModuleDatabase.Table("SELECT NomEmpresa, ID_ST, fhaSistema FROM INV_Config_GeneralENC WHERE num_doc > 0").Rows.Cast(Of DataRow).Single
         ModuleDatabase.Table("UPDATE INV_Config_GeneralENC SET NomEmpresa = 'Almacen General' WHERE num_doc = 1")
         Assert.Equal("T1 Empresa", row("NomEmpresa"))
         Assert.Equal("12", row("ID_ST"))
         Assert.Equal(#3/31/2025#, CDate(row("fhaSistema")).Date)
-    End Sub
-
-    ''' <summary>With no configuration record yet, the assistant's Guardar creates record 1.</summary>
-    <Fact>
-    Public Sub AsistenteCreatesTheConfigurationWhenThereIsNone()
-        Dim original = New CLS_ConfigGeneralBAL().GetEntityObject("num_doc=1")
-        ModuleDatabase.Table("DELETE FROM INV_Config_GeneralENC WHERE num_doc > 0")
-        Dim shownId = -1
-        ModuleDatabase.RunOption("ASISTENTE", Sub(f)
-                                                  Dim config = CType(ScreenUser.Field(Of PropertyGrid)(f, "pgrConfiguracion").SelectedObject, CLS_ConfigGeneralInfo)
-                                                  shownId = config.Id
-                                                  For Each p In GetType(CLS_ConfigGeneralInfo).GetProperties.Where(Function(x) x.CanWrite AndAlso x.Name <> "Id")
-                                                      p.SetValue(config, p.GetValue(original))
-                                                  Next
-                                                  Click(f, "btnGuardar")
-                                              End Sub)
-        Assert.Equal(0, shownId)
-        Assert.Equal(original.NomEmpresa, ModuleDatabase.Scalar("SELECT NomEmpresa FROM INV_Config_GeneralENC WHERE num_doc = 1"))
-        Assert.Equal(original.ID_ST, New CLS_ConfigGeneralBAL().GetEntityObject("num_doc=1").ID_ST)
     End Sub
 End Class

@@ -8,6 +8,9 @@ Imports LORVAVEX.MINETRA.Satelites.Compras
 Public Class ModuleDatabase
     Public ReadOnly ChkMessages As List(Of String)
     Public ReadOnly ChkComMessages As List(Of String)
+    ''' <summary>What CHK and CHKCOM registered after the first run, and after a second one.</summary>
+    Public ReadOnly Registered, RegisteredAgain As String
+    Public ReadOnly SecondRunMessages As New List(Of String)
 
     Public Sub New()
         Dim conn = Environment.GetEnvironmentVariable("INVENT_CONNECTION")
@@ -26,7 +29,17 @@ Public Class ModuleDatabase
         End Using
         ChkMessages = RunOption("CHK")
         ChkComMessages = RunOption("CHKCOM")
+        Registered = Registrations()
+        SecondRunMessages.AddRange(RunOption("CHK"))
+        SecondRunMessages.AddRange(RunOption("CHKCOM"))
+        RegisteredAgain = Registrations()
     End Sub
+
+    Private Shared Function Registrations() As String
+        Return CStr(Scalar("SELECT CONCAT_WS(',', (SELECT COUNT(*) FROM dbconf_bloq), (SELECT COUNT(*) FROM dbtemplate_fields), " &
+            "(SELECT COUNT(*) FROM dbmenu), (SELECT COUNT(*) FROM dbribbon), (SELECT COUNT(*) FROM dbreports), (SELECT COUNT(*) FROM dbsubsets), " &
+            "(SELECT COUNT(*) FROM dbtab_est), (SELECT COUNT(*) FROM dbalertas), (SELECT COUNT(*) FROM dbtemplate_filters), (SELECT COUNT(*) FROM INV_DepartamentosENC))"))
+    End Function
 
     ''' <summary>Runs a menu option as Invent.exe USER PASS KEY p1.. does; returns the messages it showed.</summary>
     Public Shared Function RunOption(ByVal key As String, ParamArray params As String()) As List(Of String)

@@ -22,12 +22,11 @@ Public Class ReportJobsTests
         If Folios Is Nothing Then Folios = MakeData()
     End Sub
 
-    ' In 2001 (no other test's dates): group T4G with department T4D's expense account, supplier T4RFC (30 days' credit),
+    ' In 2001 (no other test's dates): group T4G with an expense account for department T4D, supplier T4RFC (30 days' credit),
     ' products T4-A..T4-D; entries 401 (Mar 5) and 404 (Apr 2), exit to T4D 402, transfer exit 403, direct exit 405;
     ' stock then A 9, B 3, C -2, D 0. A purchase order and a special requisition (Mar 1) and a count of A only.
     Private Shared Function MakeData() As Dictionary(Of String, String)
         Dim conn = ModuleDatabase.Connection
-        Call New CLS_DepartamentoBAL().Save(New CLS_DepartamentoInfo With {.Clave = "T4D", .Descripcion = "T4 DEPTO"})
         Call New CLS_GrupoArticuloBAL().Save(New CLS_GrupoArticuloInfo With {.Clave = "T4G", .Descripcion = "T4 GRUPO",
             .Detalle = New List(Of CLS_GrupoArticuloDETInfo) From {New CLS_GrupoArticuloDETInfo With {.CveDepto = "T4D", .CuentaContable = "T4-GASTO"}}})
         Call New Inv.BusinessLayer.CLS_SupplierBAL().Save(New Inv.EntityObjects.CLS_SupplierInfo With {
@@ -87,6 +86,7 @@ Public Class ReportJobsTests
     <InlineData("inv_Existencia", "2001-04-01;2001-04-30;T4-A;T4-C;N", "CLAVE,TIPO,EXISTENCIA", "T4-A:SALDO INICIAL:4|T4-A:ENTRADA POR COMPRA:9|T4-C:SALDO INICIAL:0|T4-C:SALIDA DIRECTA:-2")>
     <InlineData("inv_ExistenciaEx", "2001-04-01;2001-04-30;T4-A;T4-D;N", "CLAVE,EXISTENCIA INICIAL,ENTRADAS,SALIDAS,EXISTENCIA FINAL", "T4-A:4:5:0:9|T4-B:3:0:0:3|T4-C:0:0:2:-2")>
     <InlineData("inv_ExistenciaXGrupo", "2001-03-01;2001-03-31;T4G;T4G;N;C", "CLAVE,ENTRADAS,SALIDAS,EXISTENCIA FINAL", "T4-A:10:6:4|T4-B:4:1:3")>
+    <InlineData("inv_ArticulosLentoMovimiento", "2001-04-30;30;T4G;C;N", "CLAVE,ULTIMO MOVIMIENTO,DIAS SIN MOVIMIENTO", "T4-B:2001-03-12:49")>
     <InlineData("inv_CambioPrecios", "M;2001-03-01;2001-04-30;T4G;C", "CLAVE,PERIODO,PRECIO,PORCENTAJE", "T4-A:2001-03:2:|T4-A:2001-04:3:50|T4-B:2001-03:5:")>
     <InlineData("inv_CostoXDepto", "2001-03-01;2001-03-31;T4D", "DEPARTAMENTO,CANTIDAD,COSTO", "T4D:6:12")>
     <InlineData("inv_CostoArtXDeptoXGrupoDet", "2001-03-01;2001-03-31;T4D;T4G;C;S;N", "CLAVE,DOCUMENTO,CANTIDAD,COSTO", "T4-A:402:6:12")>

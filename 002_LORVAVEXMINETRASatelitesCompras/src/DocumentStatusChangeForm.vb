@@ -272,23 +272,29 @@ Public Class DocumentStatusChangeForm
             ' This lets the disabled button and its new text repaint before the long-running work
             ' starts.
             Application.DoEvents()
-            ' Stock recalculation and the negative-stock report only run when CambiaEstatus
-            ' returned nonzero.
-            If CambiaEstatus() <> 0 Then
-                'Recálculo de Existencias del documento cambiado
-                Button1.Text = "Procesando... Recálculo"
-                Dim combal As New CLS_BasicReportBAL
-                ' Stock is recalculated from the changed document's date.
-                combal.RecalculoExistencias(DocumentoCambiado.FechaDocumento)
+            Try
+                ' Stock recalculation and the negative-stock report only run when CambiaEstatus
+                ' returned nonzero.
+                If CambiaEstatus() <> 0 Then
+                    'Recálculo de Existencias del documento cambiado
+                    Button1.Text = "Procesando... Recálculo"
+                    Dim combal As New CLS_BasicReportBAL
+                    ' Stock is recalculated from the changed document's date.
+                    combal.RecalculoExistencias(DocumentoCambiado.FechaDocumento)
 
-                Dim repo As New WinForms.eBook.CLS_Report
-                Dim bal As New CLS_ReportBAL
-                repo.PerformReport(bal.GetId("inv_ArticulosNegativos"), New ArrayList, 0)
-                MsgBox("Se ha finalizado el proceso de cambio de Estatus y de Recálculo exitosamente")
+                    Dim repo As New WinForms.eBook.CLS_Report
+                    Dim bal As New CLS_ReportBAL
+                    repo.PerformReport(bal.GetId("inv_ArticulosNegativos"), New ArrayList, 0)
+                    MsgBox("Se ha finalizado el proceso de cambio de Estatus y de Recálculo exitosamente")
+                    Button1.Text = "Cambiar Estado de Documento"
+                    Button1.Enabled = True
+                    CargarDocumentos()
+                End If
+            Catch ex As Exception
+                MsgBox("Error en DocumentStatusChangeForm: " & ex.Message)
                 Button1.Text = "Cambiar Estado de Documento"
                 Button1.Enabled = True
-                CargarDocumentos()
-            End If
+            End Try
         Else
             MsgBox("No ha Seleccionado un documento")
         End If

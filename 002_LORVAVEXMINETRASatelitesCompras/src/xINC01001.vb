@@ -45,7 +45,7 @@ Public Class xINC01001
             almacen.Id = IdAlmacen
             almacen.Descripcion = txtDescripcion.Text.Trim
             almacen.ProyectoID = txtProyecto.Text
-            almacen.EntradaTraspaso = txtEntradaTraspaso.Text
+            almacen.EntradaTraspaso = Val(txtEntradaTraspaso.Text)
             balAlmacen.Save(almacen)
             btnNuevo_Click(sender, e)
             CargarAlmacenes()
