@@ -4,6 +4,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.DataLayer
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports Com = LORVAVEX.MINETRA.Satelites.ComprasCore
 Imports Inv = LORVAVEX.MINETRA.Satelites.InventCore
+Imports Linea = LORVAVEX.MINETRA.Satelites.ComprasCore.EntityObjects.CLS_DocumentoGeneralDETInfo
 
 ''' <summary>
 ''' Jobs 7-10, 18 and 19: the purchases day (CIERRECOM, ABRECOM), the stock-replenishment requisition (RCFROMINV),
@@ -24,6 +25,35 @@ Public Class ComprasJobsTests
         ScreenUser.Field(Of Button)(f, name).PerformClick()
     End Sub
 
+    ''' <summary>
+    ''' Runs an option with the user at its window: Usuario plays on it once ScreenUser's tick is over (the message
+    ''' boxes and windows that opens are handled from later ticks), then it is closed. Any other window (a report
+    ''' preview) has its rows kept in Vista and is closed. A failure of Usuario is thrown here.
+    ''' </summary>
+    Private Shared Function Run(ByVal key As String, ByVal Usuario As Action(Of Form), Optional ByVal Vista As DataTable = Nothing) As List(Of String)
+        Dim fallo As Exception = Nothing
+        Dim ventana As Form = Nothing
+        Dim msgs = ModuleDatabase.RunOption(key, Sub(f)
+                                                     If ventana Is Nothing Then
+                                                         ventana = f
+                                                         f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                             Try
+                                                                                                 Usuario(f)
+                                                                                             Catch ex As Exception
+                                                                                                 fallo = ex
+                                                                                             End Try
+                                                                                             f.Close()
+                                                                                         End Sub))
+                                                     Else
+                                                         Dim grid = f.Controls.OfType(Of DataGridView).FirstOrDefault
+                                                         If grid IsNot Nothing AndAlso Vista IsNot Nothing Then Vista.Merge(CType(grid.DataSource, DataTable))
+                                                         f.Close()
+                                                     End If
+                                                 End Sub)
+        If fallo IsNot Nothing Then Throw New Exception(key & ": " & fallo.Message, fallo)
+        Return msgs
+    End Function
+
     ''' <summary>A catalogue article (eProduct) in group Grupo.</summary>
     Private Shared Function Articulo(ByVal Clave As String, ByVal Grupo As String, ByVal Existencia As Double, ByVal Minimo As Double,
                                      ByVal Maximo As Double, Optional ByVal Costo As Double = 0) As Integer
@@ -40,7 +70,7 @@ Public Class ComprasJobsTests
     End Function
 
     ''' <summary>A purchase document saved through ComprasCore's own business class.</summary>
-    Private Shared Function DocCompras(ByVal Tipo As Double, ByVal Estatus As String, ParamArray Lineas As Com.EntityObjects.CLS_DocumentoGeneralDETInfo()) As Integer
+    Private Shared Function DocCompras(ByVal Tipo As Double, ByVal Estatus As String, ParamArray Lineas As Linea()) As Integer
         Dim doc As New Com.EntityObjects.CLS_DocumentoGeneralInfo With {
             .TipodeDocumento = Tipo, .Estatus = Estatus, .ClaveDepartamen = "D1", .NombreDepartame = "Mantenimiento",
             .FechaDocumento = FechaCompras(), .FechaEntrega = FechaCompras(), .Observaciones1 = "prueba"}
@@ -48,7 +78,11 @@ Public Class ComprasJobsTests
         Return New Com.BusinessLayer.CLS_DocumentoGeneralBAL().Save(doc)
     End Function
 
-    Private Shared Function Lineas(ByVal sql As String, ParamArray values As Object()) As String
+    Private Shared Function EstatusCompras(ByVal Num_Doc As Integer) As Object
+        Return ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", Num_Doc)
+    End Function
+
+    Private Shared Function Filas(ByVal sql As String, ParamArray values As Object()) As String
         Return String.Join(";", ModuleDatabase.Table(sql, values).Rows.Cast(Of DataRow).Select(
                            Function(r) String.Join(",", r.ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0.##"), v.ToString)))))
     End Function
@@ -60,10 +94,10 @@ Public Class ComprasJobsTests
         Articulo("T3CIE2", "T3CIE", 9, 5, 20)
         Dim antes = FechaCompras()
         Dim mostrada As Date
-        Dim msgs = ModuleDatabase.RunOption("CIERRECOM", Sub(f)
-                                                             mostrada = ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value
-                                                             Click(f, "SimpleButton1")
-                                                         End Sub)
+        Dim msgs = Run("CIERRECOM", Sub(f)
+                                        mostrada = ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value
+                                        Click(f, "SimpleButton1")
+                                    End Sub)
         Assert.Equal(antes, mostrada)
         Assert.Contains("Proceso Terminado.", msgs)
         Assert.Equal(antes.Date.AddDays(1), FechaCompras())
@@ -75,10 +109,10 @@ Public Class ComprasJobsTests
     <Fact>
     Public Sub AbreComOpensThePurchasesDayOnThePickedDate()
         Dim elegida = FechaCompras().Date.AddDays(-1)
-        Dim msgs = ModuleDatabase.RunOption("ABRECOM", Sub(f)
-                                                           ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value = elegida
-                                                           Click(f, "SimpleButton1")
-                                                       End Sub)
+        Dim msgs = Run("ABRECOM", Sub(f)
+                                      ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value = elegida
+                                      Click(f, "SimpleButton1")
+                                  End Sub)
         Assert.Contains("Proceso Terminado.", msgs)
         Assert.Equal(elegida, FechaCompras())
         Assert.Equal(String.Format("Apertura de dia. Fecha de compras: {0}/{1}/{2}", elegida.Day, elegida.Month, elegida.Year),
@@ -87,17 +121,11 @@ Public Class ComprasJobsTests
 
     ' ---- Job 9: RCFROMINV ----
     Private Shared Function RunRcFromInv(ByVal preview As DataTable) As List(Of String)
-        Return ModuleDatabase.RunOption("RCFROMINV", Sub(f)
-                                                         If f.GetType.Name = "xINP04001" Then
-                                                             ScreenUser.Field(Of TextBox)(f, "txtGrupo").Text = "T3RC"
-                                                             ScreenUser.Field(Of TextBox)(f, "txtOrdenacion").Text = "C"
-                                                             Click(f, "btnAceptar")
-                                                             f.Close()
-                                                         Else
-                                                             preview.Merge(CType(f.Controls.OfType(Of DataGridView).First.DataSource, DataTable))
-                                                             f.Close()
-                                                         End If
-                                                     End Sub)
+        Return Run("RCFROMINV", Sub(f)
+                                    ScreenUser.Field(Of TextBox)(f, "txtGrupo").Text = "T3RC"
+                                    ScreenUser.Field(Of TextBox)(f, "txtOrdenacion").Text = "C"
+                                    Click(f, "btnAceptar")
+                                End Sub, preview)
     End Function
 
     <Fact>
@@ -151,7 +179,7 @@ Public Class ComprasJobsTests
         Dim doc As New Com.EntityObjects.CLS_DocumentoGeneralInfo
         For Each row As DataRow In datos.Rows
             Dim producto = New LORVAVEX.MINETRA.CoreFoundation.eBook.BusinessLayer.DefaultBooks.CLS_ProductBAL().GetEntityObject(CInt(row("FOLIO")))
-            doc.Detalle.Add(New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {
+            doc.Detalle.Add(New Linea With {
                 .Cantidad = CDbl(row("SOLICITAR")), .Codigo = row("CLAVE ARTICULO").ToString, .Descripcion = row("DESCRIPCION ARTICULO").ToString,
                 .PorcIVA = Convert.ToDouble(producto.Tax), .PorcIEPS = producto.IEPS})
         Next
@@ -165,7 +193,7 @@ Public Class ComprasJobsTests
 
         Assert.Equal("1", leido.NumReqCompra)
         Assert.Equal(CDbl(cfg.ID_RC), leido.TipodeDocumento)
-        Assert.Equal("T3RB2:5:16;T3RB1:9:16", String.Join(";", leido.Detalle.Select(Function(d) d.Codigo & ":" & d.Cantidad & ":" & d.PorcIVA)))
+        Assert.Equal("T3RB1:9:16;T3RB2:5:16", String.Join(";", leido.Detalle.Select(Function(d) d.Codigo & ":" & d.Cantidad & ":" & d.PorcIVA)))
         Assert.Equal(0, CInt(ModuleDatabase.Scalar("SELECT COUNT(*) FROM COM_DocumentoGeneralDET WHERE Codigo LIKE 'T3RB%'")))
     End Sub
 
@@ -174,8 +202,8 @@ Public Class ComprasJobsTests
     Private Shared Function EntradaDeOrden(ByVal Clave As String, ByVal EstatusEntrada As String) As Integer()
         Articulo(Clave & "A", Clave, 0, 0, 0)
         Articulo(Clave & "B", Clave, 0, 0, 0)
-        Dim oc = DocCompras(2, "N", New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = Clave & "A", .Cantidad = 10, .PrecioUnitario = 5, .CantFaltante = If(EstatusEntrada = "C", 10, 0)},
-                            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = Clave & "B", .Cantidad = 6, .PrecioUnitario = 5, .CantFaltante = If(EstatusEntrada = "C", 6, 0)})
+        Dim oc = DocCompras(2, "N", New Linea With {.Codigo = Clave & "A", .Cantidad = 10, .PrecioUnitario = 5, .CantFaltante = If(EstatusEntrada = "C", 10, 0)},
+                            New Linea With {.Codigo = Clave & "B", .Cantidad = 6, .PrecioUnitario = 5, .CantFaltante = If(EstatusEntrada = "C", 6, 0)})
         Dim fecha = CDate(ModuleDatabase.Scalar("SELECT fhaSistema FROM INV_Config_GeneralENC WHERE num_doc = 1"))
         Dim bal As New Inv.BusinessLayer.CLS_DocumentoGeneralBAL
         Dim entrada As New Inv.EntityObjects.CLS_DocumentoGeneralInfo With {.TipodeDocumento = 1, .Estatus = EstatusEntrada, .FechaDocumento = fecha,
@@ -190,33 +218,27 @@ Public Class ComprasJobsTests
     End Function
 
     Private Shared Function CambiaEstatus(ByVal Documento As Integer, ByVal Estatus As String, ByVal preview As DataTable) As List(Of String)
-        Return ModuleDatabase.RunOption("ESTATUS", Sub(f)
-                                                       If f.GetType.Name = "DocumentStatusChangeForm" Then
-                                                           Dim tipos = ScreenUser.Field(Of ComboBox)(f, "cmbTipoDocumento")
-                                                           tipos.SelectedIndex = tipos.FindStringExact("ENTRADA POR COMPRA")
-                                                           Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdDocumentosGenerales")
-                                                           grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Id").Value) = Documento).Cells("Id")
-                                                           ScreenUser.Field(Of ComboBox)(f, "cmbStatus").SelectedValue = Estatus
-                                                           Click(f, "Button1")
-                                                           f.Close()
-                                                       Else
-                                                           preview.Merge(CType(f.Controls.OfType(Of DataGridView).First.DataSource, DataTable))
-                                                           f.Close()
-                                                       End If
-                                                   End Sub)
+        Return Run("ESTATUS", Sub(f)
+                                  Dim tipos = ScreenUser.Field(Of ComboBox)(f, "cmbTipoDocumento")
+                                  tipos.SelectedIndex = tipos.FindStringExact("ENTRADA POR COMPRA")
+                                  Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdDocumentosGenerales")
+                                  grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Id").Value) = Documento).Cells("Id")
+                                  ScreenUser.Field(Of ComboBox)(f, "cmbStatus").SelectedValue = Estatus
+                                  Click(f, "Button1")
+                              End Sub, preview)
     End Function
 
     <Fact>
     Public Sub EstatusCancelsAnEntryReopensItsOrderAndRecalculatesStock()
         Dim docs = EntradaDeOrden("T3ES", "A")
-        Assert.Equal("A", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", docs(1)))
+        Assert.Equal("A", EstatusCompras(docs(1)))
         Dim preview As New DataTable
         Dim msgs = CambiaEstatus(docs(0), "C", preview)
         Assert.Contains("Se ha finalizado el proceso de cambio de Estatus y de Recálculo exitosamente", msgs)
         Assert.Equal("C", ModuleDatabase.Scalar("SELECT Estatus FROM INV_DocumentoGeneralENC WHERE num_doc = @p0", docs(0)))
-        Assert.Equal("N", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", docs(1)))
-        Assert.Equal("T3ESA,10;T3ESB,6", Lineas("SELECT Codigo, CantFaltante FROM COM_DocumentoGeneralDET WHERE num_doc = @p0 ORDER BY Codigo", docs(1)))
-        Assert.Equal("T3ESA,-4;T3ESB,0", Lineas("SELECT Clave, Exis_TeorU FROM eProductENC WHERE Clave LIKE 'T3ES%' ORDER BY Clave"))
+        Assert.Equal("N", EstatusCompras(docs(1)))
+        Assert.Equal("T3ESA,10;T3ESB,6", Filas("SELECT Codigo, CantFaltante FROM COM_DocumentoGeneralDET WHERE num_doc = @p0 ORDER BY Codigo", docs(1)))
+        Assert.Equal("T3ESA,-4;T3ESB,0", Filas("SELECT Clave, Exis_TeorU FROM eProductENC WHERE Clave LIKE 'T3ES%' ORDER BY Clave"))
         Assert.Equal(1, preview.Select("CLAVE = 'T3ESA'").Length)
     End Sub
 
@@ -225,9 +247,9 @@ Public Class ComprasJobsTests
         Dim docs = EntradaDeOrden("T3EO", "C")
         Dim msgs = CambiaEstatus(docs(0), "A", New DataTable)
         Assert.Contains("Se ha finalizado el proceso de cambio de Estatus y de Recálculo exitosamente", msgs)
-        Assert.Equal("A", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", docs(1)))
-        Assert.Equal("T3EOA,0;T3EOB,0", Lineas("SELECT Codigo, CantFaltante FROM COM_DocumentoGeneralDET WHERE num_doc = @p0 ORDER BY Codigo", docs(1)))
-        Assert.Equal("T3EOA,6;T3EOB,6", Lineas("SELECT Clave, Exis_TeorU FROM eProductENC WHERE Clave LIKE 'T3EO%' ORDER BY Clave"))
+        Assert.Equal("A", EstatusCompras(docs(1)))
+        Assert.Equal("T3EOA,0;T3EOB,0", Filas("SELECT Codigo, CantFaltante FROM COM_DocumentoGeneralDET WHERE num_doc = @p0 ORDER BY Codigo", docs(1)))
+        Assert.Equal("T3EOA,6;T3EOB,6", Filas("SELECT Clave, Exis_TeorU FROM eProductENC WHERE Clave LIKE 'T3EO%' ORDER BY Clave"))
     End Sub
 
     ' ---- Job 18: SURTEREQ ----
@@ -236,20 +258,20 @@ Public Class ComprasJobsTests
         Articulo("T3SRA", "T3SR", 40, 5, 50, 1200)
         Articulo("T3SRB", "T3SR", 2, 5, 20, 60)
         Dim req = DocCompras(1, "PS",
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3SRA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 4},
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3SRB", .Existencia = 2, .Minimo = 5, .Maximo = 20, .CantReqCompra = 10, .CantReqAlmacen = 3})
+            New Linea With {.Codigo = "T3SRA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 4},
+            New Linea With {.Codigo = "T3SRB", .Existencia = 2, .Minimo = 5, .Maximo = 20, .CantReqCompra = 10, .CantReqAlmacen = 3})
         Dim msgs = ModuleDatabase.RunOption("SURTEREQ", req.ToString)
 
         Dim r = ModuleDatabase.Table("SELECT Estatus, DoctoSD, DoctoRC, DoctoRA FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", req).Rows(0)
         Assert.Equal("SP", r("Estatus"))
         Assert.Equal(String.Format("Se generó correctamente Docto de Salida a Depto. Folio: {0}{3}Se generó correctamente Requisición para Compra. Folio: {1}{3}Se generó correctamente Requisición a Almacen. Folio {2}{3}",
                                    CInt(r("DoctoSD")), CInt(r("DoctoRC")), CInt(r("DoctoRA")), vbCrLf), Assert.Single(msgs))
-        Assert.Equal("2,A,D1,T3SRA,4,30,139.2", Lineas("SELECT h.TipodeDocumento, h.Estatus, h.ClaveDepartamen, d.Codigo, d.Cantidad, d.PrecioUnitario, h.TotalGeneral " &
+        Assert.Equal("2,A,D1,T3SRA,4,30,139.2", Filas("SELECT h.TipodeDocumento, h.Estatus, h.ClaveDepartamen, d.Codigo, d.Cantidad, d.PrecioUnitario, h.TotalGeneral " &
                                                        "FROM INV_DocumentoGeneralENC h JOIN INV_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC WHERE h.num_doc = @p0", r("DoctoSD")))
-        Assert.Equal("36", Lineas("SELECT Exis_TeorU FROM eProductENC WHERE Clave = 'T3SRA'"))
+        Assert.Equal("36", Filas("SELECT Exis_TeorU FROM eProductENC WHERE Clave = 'T3SRA'"))
         Const docto = "SELECT h.TipodeDocumento, h.Estatus, h.DoctoOrigen, d.Codigo, d.Cantidad FROM COM_DocumentoGeneralENC h JOIN COM_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC WHERE h.num_doc = @p0"
-        Assert.Equal("5,N," & req & ",T3SRB,10", Lineas(docto, r("DoctoRC")))
-        Assert.Equal("1,PS," & req & ",T3SRB,3", Lineas(docto, r("DoctoRA")))
+        Assert.Equal("5,N," & req & ",T3SRB,10", Filas(docto, r("DoctoRC")))
+        Assert.Equal("1,PS," & req & ",T3SRB,3", Filas(docto, r("DoctoRA")))
     End Sub
 
     ''' <summary>Each line is checked against its own article: an article not in the catalogue counts as 0, and a line whose stock moved stops the whole run.</summary>
@@ -257,17 +279,17 @@ Public Class ComprasJobsTests
     Public Sub SurteReqChecksEachLineAgainstItsOwnArticle()
         Articulo("T3SCA", "T3SC", 40, 5, 50, 1200)
         Dim especial = DocCompras(1, "PS",
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3SCA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 1},
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3SC-ESPECIAL", .CantReqCompra = 2})
+            New Linea With {.Codigo = "T3SCA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 1},
+            New Linea With {.Codigo = "T3SC-ESPECIAL", .CantReqCompra = 2})
         Dim movida = DocCompras(1, "PS",
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3SCA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 1})
+            New Linea With {.Codigo = "T3SCA", .Existencia = 40, .Minimo = 5, .Maximo = 50, .CantSalidas = 1})
 
         ModuleDatabase.RunOption("SURTEREQ", especial.ToString)
         Dim msgs = ModuleDatabase.RunOption("SURTEREQ", movida.ToString)
 
-        Assert.Equal("ST", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", especial))
+        Assert.Equal("ST", EstatusCompras(especial))
         Assert.StartsWith("El proceso no puede ejecutarse, ya que los articulos", Assert.Single(msgs))
-        Assert.Equal("PS,0", Lineas("SELECT Estatus, DoctoSD FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", movida))
+        Assert.Equal("PS,0", Filas("SELECT Estatus, DoctoSD FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", movida))
     End Sub
 
     ' ---- Job 19: AUTORIZAOC ----
@@ -275,33 +297,39 @@ Public Class ComprasJobsTests
     Public Sub AutorizaOcMakesOneOrderPerSupplier()
         Dim p1 = Proveedor("T3AOP1"), p2 = Proveedor("T3AOP2")
         Dim rc = DocCompras(5, "N",
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3AO1", .CantAutCompra = 5, .PrecioUnitario = 10, .PorcIVA = 16, .PorcIEPS = 8, .FolioProveedor = p1},
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3AO2", .CantAutCompra = 2, .PrecioUnitario = 100, .PorcIVA = 16, .FolioProveedor = p2},
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3AO3", .CantAutCompra = 3, .PrecioUnitario = 20, .FolioProveedor = p1})
+            New Linea With {.Codigo = "T3AO1", .CantAutCompra = 5, .PrecioUnitario = 10, .PorcIVA = 16, .PorcIEPS = 8, .FolioProveedor = p1},
+            New Linea With {.Codigo = "T3AO2", .CantAutCompra = 2, .PrecioUnitario = 100, .PorcIVA = 16, .FolioProveedor = p2},
+            New Linea With {.Codigo = "T3AO3", .CantAutCompra = 3, .PrecioUnitario = 20, .FolioProveedor = p1})
         Dim msgs = ModuleDatabase.RunOption("AUTORIZAOC", rc.ToString)
 
         Assert.StartsWith("Se han generado correctamente las Ordenes de Compra:", Assert.Single(msgs))
-        Assert.Equal("T3AOP1,N,110,8,4,122,T3AO1|5|10,T3AO3|3|20;T3AOP2,N,200,32,0,232,T3AO2|2|100",
-                     Lineas("SELECT h.ClaveProveedor, h.Estatus, h.TotalSubTotal, h.TotalIVA, h.IEPS, h.TotalGeneral, " &
-                            "GROUP_CONCAT(CONCAT_WS('|', d.Codigo, d.Cantidad + 0, d.PrecioUnitario + 0) ORDER BY d.Codigo) " &
-                            "FROM COM_DocumentoGeneralENC h JOIN COM_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC " &
-                            "WHERE h.TipodeDocumento = 2 AND h.DoctoOrigen = @p0 GROUP BY h.CVE_ENC ORDER BY h.ClaveProveedor", rc))
-        Assert.Equal("AC", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", rc))
+        Assert.Equal("T3AOP1,N,110,8,4,122;T3AOP2,N,200,32,0,232",
+                     Filas("SELECT ClaveProveedor, Estatus, TotalSubTotal, TotalIVA, IEPS, TotalGeneral FROM COM_DocumentoGeneralENC " &
+                            "WHERE TipodeDocumento = 2 AND DoctoOrigen = @p0 ORDER BY ClaveProveedor", rc))
+        Assert.Equal("T3AOP1,T3AO1,5,10;T3AOP2,T3AO2,2,100;T3AOP1,T3AO3,3,20",
+                     Filas("SELECT h.ClaveProveedor, d.Codigo, d.Cantidad, d.PrecioUnitario FROM COM_DocumentoGeneralENC h " &
+                            "JOIN COM_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC WHERE h.DoctoOrigen = @p0 ORDER BY d.Codigo", rc))
+        Assert.Equal("AC", EstatusCompras(rc))
     End Sub
 
-    ''' <summary>A line already authorized is not ordered again; a line with no supplier keeps the requisition open.</summary>
+    ''' <summary>
+    ''' Lines a requisition cannot fully order: one whose supplier is not in the catalogue gets an order without
+    ''' supplier, one with no supplier keeps the requisition open, and a second run orders no line twice.
+    ''' </summary>
     <Fact>
     Public Sub AutorizaOcOrdersEachLineOnce()
         Dim p1 = Proveedor("T3AUP1")
         Dim rc = DocCompras(5, "N",
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3AU1", .CantAutCompra = 5, .PrecioUnitario = 10, .FolioProveedor = p1},
-            New Com.EntityObjects.CLS_DocumentoGeneralDETInfo With {.Codigo = "T3AU2", .CantAutCompra = 1, .PrecioUnitario = 10})
+            New Linea With {.Codigo = "T3AU1", .CantAutCompra = 5, .PrecioUnitario = 10, .FolioProveedor = p1},
+            New Linea With {.Codigo = "T3AU2", .CantAutCompra = 1, .PrecioUnitario = 10},
+            New Linea With {.Codigo = "T3AU3", .CantAutCompra = 2, .PrecioUnitario = 10, .FolioProveedor = 99999})
         ModuleDatabase.RunOption("AUTORIZAOC", rc.ToString)
         Dim msgs = ModuleDatabase.RunOption("AUTORIZAOC", rc.ToString)
 
         Assert.Equal("No se generó ningún documento de Orden de Compra", Assert.Single(msgs))
-        Assert.Equal("N", ModuleDatabase.Scalar("SELECT Estatus FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", rc))
-        Assert.Equal("T3AU1,5", Lineas("SELECT d.Codigo, d.Cantidad FROM COM_DocumentoGeneralENC h JOIN COM_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC WHERE h.DoctoOrigen = @p0", rc))
+        Assert.Equal("N", EstatusCompras(rc))
+        Assert.Equal("T3AUP1,T3AU1,5;,T3AU3,2", Filas("SELECT h.ClaveProveedor, d.Codigo, d.Cantidad FROM COM_DocumentoGeneralENC h " &
+                                                      "JOIN COM_DocumentoGeneralDET d ON d.CVE_ENC = h.CVE_ENC WHERE d.DocReqCompra = @p0 ORDER BY d.Codigo", rc))
     End Sub
 
     ''' <summary>A purchase document saved without a connection keeps its FueFaltante, as one saved with a connection does.</summary>

@@ -180,6 +180,8 @@ Public Class FormJobsTests
         Assert.Equal(project.ToString, edited)
         Assert.Equal({"T1 Centro T1P", "T1 Sur T1P"}, listed.Where(Function(r) r.StartsWith("T1 ")).OrderBy(Function(r) r))
         Assert.Equal(2, CInt(ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC WHERE num_doc > 0 AND Descripcion LIKE 'T1 %' AND ProyectoID = @p0", project)))
+        ' CHK reloads INV_Proyectos from the project list, so these warehouses would point at another project.
+        ModuleDatabase.Table("DELETE FROM INV_AlmacenesENC WHERE Descripcion LIKE 'T1 %'")
     End Sub
 
     <Fact>

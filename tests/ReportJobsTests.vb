@@ -24,7 +24,7 @@ Public Class ReportJobsTests
 
     ' In 2001 (no other test's dates): group T4G with an expense account for department T4D, supplier T4RFC (30 days' credit),
     ' products T4-A..T4-D; entries 401 (Mar 5) and 404 (Apr 2), exit to T4D 402, transfer exit 403, direct exit 405;
-    ' stock then A 9, B 3, C -2, D 0. A purchase order and a special requisition (Mar 1) and a count of A only.
+    ' stock then A 9, B 3, C -2, D 0. A purchase order, a special requisition (Mar 1) and a count in which only A has units.
     Private Shared Function MakeData() As Dictionary(Of String, String)
         Dim conn = ModuleDatabase.Connection
         Call New CLS_GrupoArticuloBAL().Save(New CLS_GrupoArticuloInfo With {.Clave = "T4G", .Descripcion = "T4 GRUPO",

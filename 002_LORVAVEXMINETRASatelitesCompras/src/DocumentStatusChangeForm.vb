@@ -26,9 +26,9 @@ Public Class DocumentStatusChangeForm
     Private Sub CargarTiposDocumento()
         Dim ListaTipoDocumento As List(Of CLS_TipoDocumentoInfo) = balTipoDocumento.GetTipoDocumento
 
-        cmbTipoDocumento.DataSource = ListaTipoDocumento
         cmbTipoDocumento.ValueMember = "TipodeDocumento"
         cmbTipoDocumento.DisplayMember = "Nombre"
+        cmbTipoDocumento.DataSource = ListaTipoDocumento
 
     End Sub
 

@@ -19,7 +19,7 @@ BEGIN
      AND IFNULL(h.OrdendeCompra, '') NOT IN ('', '0')
      AND o.TipodeDocumento = (SELECT c.ID_OC FROM COM_Config_GeneralENC c WHERE c.num_doc > 0 ORDER BY c.num_doc LIMIT 1)
    ORDER BY o.num_doc DESC LIMIT 1;
-  IF vCveOrden IS NOT NULL AND vEstatusOrden IN ('F', 'A') THEN
+  IF vCveOrden IS NOT NULL AND vEstatusOrden IN ('N', 'F', 'A') THEN
     UPDATE COM_DocumentoGeneralDET od SET od.CantFaltante = IFNULL(od.CantFaltante, 0) + IFNULL(OLD.Cantidad, 0)
      WHERE od.CVE_ENC = vCveOrden AND od.Codigo = OLD.Codigo;
     UPDATE COM_DocumentoGeneralENC o
