@@ -21,37 +21,23 @@ Public Class ComprasJobsTests
         Return CDate(ModuleDatabase.Scalar("SELECT fhaSistema FROM COM_Config_GeneralENC WHERE num_doc = 1"))
     End Function
 
-    Private Shared Sub Click(ByVal f As Form, ByVal name As String)
-        ScreenUser.Field(Of Button)(f, name).PerformClick()
-    End Sub
-
     ''' <summary>
-    ''' Runs an option with the user at its window: Usuario plays on it once ScreenUser's tick is over (the message
-    ''' boxes and windows that opens are handled from later ticks), then it is closed. Any other window (a report
-    ''' preview) has its rows kept in Vista and is closed. A failure of Usuario is thrown here.
+    ''' Runs an option with the user at its window: Usuario plays on it, then it is closed. Any other window (a report
+    ''' preview) has its rows kept in Vista and is closed.
     ''' </summary>
     Private Shared Function Run(ByVal key As String, ByVal Usuario As Action(Of Form), Optional ByVal Vista As DataTable = Nothing) As List(Of String)
-        Dim fallo As Exception = Nothing
         Dim ventana As Form = Nothing
-        Dim msgs = ModuleDatabase.RunOption(key, Sub(f)
+        Return ModuleDatabase.RunOption(key, Sub(f)
                                                      If ventana Is Nothing Then
                                                          ventana = f
-                                                         f.BeginInvoke(New MethodInvoker(Sub()
-                                                                                             Try
-                                                                                                 Usuario(f)
-                                                                                             Catch ex As Exception
-                                                                                                 fallo = ex
-                                                                                             End Try
-                                                                                             f.Close()
-                                                                                         End Sub))
+                                                         Usuario(f)
+                                                         f.Close()
                                                      Else
                                                          Dim grid = f.Controls.OfType(Of DataGridView).FirstOrDefault
                                                          If grid IsNot Nothing AndAlso Vista IsNot Nothing Then Vista.Merge(CType(grid.DataSource, DataTable))
                                                          f.Close()
                                                      End If
                                                  End Sub)
-        If fallo IsNot Nothing Then Throw New Exception(key & ": " & fallo.Message, fallo)
-        Return msgs
     End Function
 
     ''' <summary>A catalogue article (eProduct) in group Grupo.</summary>
@@ -96,7 +82,7 @@ Public Class ComprasJobsTests
         Dim mostrada As Date
         Dim msgs = Run("CIERRECOM", Sub(f)
                                         mostrada = ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value
-                                        Click(f, "SimpleButton1")
+                                        ScreenUser.Click(f, "SimpleButton1")
                                     End Sub)
         Assert.Equal(antes, mostrada)
         Assert.Contains("Proceso Terminado.", msgs)
@@ -111,7 +97,7 @@ Public Class ComprasJobsTests
         Dim elegida = FechaCompras().Date.AddDays(-1)
         Dim msgs = Run("ABRECOM", Sub(f)
                                       ScreenUser.Field(Of DateTimePicker)(f, "DateEdit1").Value = elegida
-                                      Click(f, "SimpleButton1")
+                                      ScreenUser.Click(f, "SimpleButton1")
                                   End Sub)
         Assert.Contains("Proceso Terminado.", msgs)
         Assert.Equal(elegida, FechaCompras())
@@ -124,7 +110,7 @@ Public Class ComprasJobsTests
         Return Run("RCFROMINV", Sub(f)
                                     ScreenUser.Field(Of TextBox)(f, "txtGrupo").Text = "T3RC"
                                     ScreenUser.Field(Of TextBox)(f, "txtOrdenacion").Text = "C"
-                                    Click(f, "btnAceptar")
+                                    ScreenUser.Click(f, "btnAceptar")
                                 End Sub, preview)
     End Function
 
@@ -224,7 +210,7 @@ Public Class ComprasJobsTests
                                   Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdDocumentosGenerales")
                                   grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("Id").Value) = Documento).Cells("Id")
                                   ScreenUser.Field(Of ComboBox)(f, "cmbStatus").SelectedValue = Estatus
-                                  Click(f, "Button1")
+                                  ScreenUser.Click(f, "Button1")
                               End Sub, preview)
     End Function
 

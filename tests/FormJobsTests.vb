@@ -27,24 +27,6 @@ Public Class FormJobsTests
         ModuleDatabase.Table("UPDATE INV_Config_GeneralENC SET fhaSistema = @p0 WHERE num_doc = 1", day)
     End Sub
 
-    Private Shared Sub Click(ByVal form As Form, ByVal button As String)
-        ScreenUser.Field(Of Button)(form, button).PerformClick()
-    End Sub
-
-    ''' <summary>
-    ''' Plays the user from the window's own message loop once it is up: Mono raises no timer Tick while
-    ''' one runs, so a message box shown by a click made inside OnForm would never be answered.
-    ''' </summary>
-    Private Shared Function Later(ByVal user As Action(Of Form)) As Action(Of Form)
-        Return Sub(f) f.BeginInvoke(New Action(Sub()
-                                                   Try
-                                                       user(f)
-                                                   Catch ex As Exception
-                                                       f.Close() ' what was not recorded fails the test, without hanging it
-                                                   End Try
-                                               End Sub))
-    End Function
-
     <Fact>
     Public Sub MainFormRibbonButtonsRunTheirOptions()
         Dim opened As New List(Of String)
@@ -93,10 +75,10 @@ Public Class FormJobsTests
         SetSystemDate(#3/31/2025#)
         Call New CLS_eProductBAL().Save(New Product With {.Code = "T1-M", .Description = "Rondana", .MinQuantity = 5}, ModuleDatabase.Connection)
         Dim shown As Date
-        Dim messages = ModuleDatabase.RunOption("CIERRE", Later(Sub(f)
+        Dim messages = ModuleDatabase.RunOption("CIERRE", Sub(f)
                                                               shown = ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime
-                                                              Click(f, "SimpleButton1")
-                                                          End Sub))
+                                                              ScreenUser.Click(f, "SimpleButton1")
+                                                          End Sub)
         Assert.Equal(#3/31/2025#, shown.Date)
         Assert.Contains("Proceso Terminado.", messages)
         Assert.Equal(#4/1/2025#, CDate(ModuleDatabase.Scalar(SystemDate)))
@@ -107,10 +89,10 @@ Public Class FormJobsTests
     <Fact>
     Public Sub AperturaOpensThePickedDay()
         SetSystemDate(#3/31/2025#)
-        Dim messages = ModuleDatabase.RunOption("APERTURA", Later(Sub(f)
+        Dim messages = ModuleDatabase.RunOption("APERTURA", Sub(f)
                                                                 ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime = #7/15/2025#
-                                                                Click(f, "SimpleButton1")
-                                                            End Sub))
+                                                                ScreenUser.Click(f, "SimpleButton1")
+                                                            End Sub)
         Assert.Contains("Proceso Terminado.", messages)
         Assert.Equal(#7/15/2025#, CDate(ModuleDatabase.Scalar(SystemDate)))
     End Sub
@@ -137,17 +119,17 @@ Public Class FormJobsTests
             docs.Save(doc)
         Next
         Dim negatives As New List(Of String)
-        ModuleDatabase.RunOption("RECALCULO", Later(Sub(f)
+        ModuleDatabase.RunOption("RECALCULO", Sub(f)
                                                   If TypeOf f Is xINP01001 Then
                                                       ScreenUser.Field(Of DevExpress.XtraEditors.DateEdit)(f, "DateEdit1").DateTime = #5/31/2029#
-                                                      Click(f, "Button1")
+                                                      ScreenUser.Click(f, "Button1")
                                                   Else
                                                       For Each row As DataRow In CType(f.Controls.OfType(Of DataGridView).Single.DataSource, DataTable).Rows
                                                           negatives.Add(CStr(row("CLAVE")))
                                                       Next
                                                       f.Close()
                                                   End If
-                                              End Sub))
+                                              End Sub)
         Const stock = "SELECT CONCAT(CAST(Exis_TeorU AS DECIMAL(18,2)), ' ', CAST(Exis_TeorC AS DECIMAL(18,2))) FROM eProductENC WHERE Clave = @p0"
         Assert.Equal("7.00 35.00", ModuleDatabase.Scalar(stock, "T1-A"))
         Assert.Equal("-4.00 -12.00", ModuleDatabase.Scalar(stock, "T1-B"))
@@ -161,22 +143,22 @@ Public Class FormJobsTests
     Public Sub AlmacenSavesNewWarehousesAndEditsTheDoubleClickedOne()
         Dim project = New LORVAVEX.MINETRA.Satelites.InventCore.DataLayer.CLS_ProyectosDAL().Insert(New CLS_ProyectosInfo With {.Clave = "T1P", .Descripcion = "Obra T1"})
         Dim listed As New List(Of String), edited = ""
-        ModuleDatabase.RunOption("ALMACEN", Later(Sub(f)
+        ModuleDatabase.RunOption("ALMACEN", Sub(f)
                                                       Dim grid = ScreenUser.Field(Of DataGridView)(f, "grdAlmacenes")
                                                       For Each name In {"T1 Norte", "T1 Sur"}
                                                           ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = name
                                                           ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text = project.ToString
-                                                          Click(f, "btnGuardar")
+                                                          ScreenUser.Click(f, "btnGuardar")
                                                       Next
                                                       Dim norte = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Descripcion").Value) = "T1 Norte").Index
                                                       grid.GetType.GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                                                           Invoke(grid, {New DataGridViewCellEventArgs(0, norte)})
                                                       edited = ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text
                                                       ScreenUser.Field(Of TextBox)(f, "txtDescripcion").Text = "T1 Centro"
-                                                      Click(f, "btnGuardar")
+                                                      ScreenUser.Click(f, "btnGuardar")
                                                       listed.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Format("{0} {1}", r.Cells("Descripcion").Value, r.Cells("ProyectoId").Value)))
                                                       f.Close()
-                                                  End Sub))
+                                                  End Sub)
         Assert.Equal(project.ToString, edited)
         Assert.Equal({"T1 Centro T1P", "T1 Sur T1P"}, listed.Where(Function(r) r.StartsWith("T1 ")).OrderBy(Function(r) r))
         Assert.Equal(2, CInt(ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC WHERE num_doc > 0 AND Descripcion LIKE 'T1 %' AND ProyectoID = @p0", project)))
@@ -187,11 +169,11 @@ Public Class FormJobsTests
     <Fact>
     Public Sub AlmacenWithoutDescriptionIsNotSaved()
         Dim before = ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC")
-        Dim messages = ModuleDatabase.RunOption("ALMACEN", Later(Sub(f)
+        Dim messages = ModuleDatabase.RunOption("ALMACEN", Sub(f)
                                                                ScreenUser.Field(Of TextBox)(f, "txtProyecto").Text = "3"
-                                                               Click(f, "btnGuardar")
+                                                               ScreenUser.Click(f, "btnGuardar")
                                                                f.Close()
-                                                           End Sub))
+                                                           End Sub)
         Assert.Contains("Capture la descripción del almacén.", messages)
         Assert.Equal(before, ModuleDatabase.Scalar("SELECT COUNT(*) FROM INV_AlmacenesENC"))
     End Sub
@@ -200,12 +182,12 @@ Public Class FormJobsTests
     Public Sub AsistenteSavesTheEditedConfiguration()
         SetSystemDate(#3/31/2025#)
         Dim shown As Date
-        Dim messages = ModuleDatabase.RunOption("ASISTENTE", Later(Sub(f)
+        Dim messages = ModuleDatabase.RunOption("ASISTENTE", Sub(f)
                                                                  Dim config = CType(ScreenUser.Field(Of PropertyGrid)(f, "pgrConfiguracion").SelectedObject, CLS_ConfigGeneralInfo)
                                                                  shown = config.fhaSistema
                                                                  config.NomEmpresa = "T1 Empresa"
-                                                                 Click(f, "btnGuardar")
-                                                             End Sub))
+                                                                 ScreenUser.Click(f, "btnGuardar")
+                                                             End Sub)
         Assert.Equal(#3/31/2025#, shown.Date)
         Assert.Contains("Configuración guardada.", messages)
         Dim row = ModuleDatabase.Table("SELECT NomEmpresa, ID_ST, fhaSistema FROM INV_Config_GeneralENC WHERE num_doc > 0").Rows.Cast(Of DataRow).Single

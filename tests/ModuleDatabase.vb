@@ -52,6 +52,7 @@ Public Class ModuleDatabase
             Dim opt As New Classes.CLS_MenuOption(key)
             opt.ParameterList.AddRange(params)
             opt.PerformOption()
+            If user.Failure IsNot Nothing Then Throw New Exception(key & ": " & user.Failure.Message, user.Failure)
             Return user.Messages
         End Using
     End Function

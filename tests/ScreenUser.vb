@@ -10,6 +10,7 @@ Public Class ScreenUser
     Public ReadOnly Messages As New List(Of String)
     Public Answer As DialogResult = DialogResult.Yes
     Public OnForm As Action(Of Form)
+    Public Failure As Exception
     Private ReadOnly Seen As New HashSet(Of Form)
     Private WithEvents Clock As New Timer With {.Interval = 100}
 
@@ -25,9 +26,25 @@ Public Class ScreenUser
                 Messages.Add(CStr(text))
                 f.DialogResult = Answer
             ElseIf f.Modal AndAlso OnForm IsNot Nothing AndAlso Seen.Add(f) Then
-                OnForm(f)
+                ' Played from the window's own loop once this tick is over: Mono raises no Tick while one
+                ' runs, so a message box shown by a click made in OnForm would never be answered.
+                f.BeginInvoke(New Action(Sub() Play(f)))
             End If
         Next
+    End Sub
+
+    ''' <summary>A failure is kept for the test and the window closed, so the test fails instead of hanging.</summary>
+    Private Sub Play(ByVal f As Form)
+        Try
+            OnForm(f)
+        Catch ex As Exception
+            Failure = ex
+            f.Close()
+        End Try
+    End Sub
+
+    Public Shared Sub Click(ByVal form As Form, ByVal button As String)
+        Field(Of Button)(form, button).PerformClick()
     End Sub
 
     ''' <summary>Reads a control of a form by its name (designer controls are Friend WithEvents).</summary>
