@@ -46,22 +46,7 @@ Namespace InventCore.DataLayer
 #Region "Insert / Update"
 
         Public Function Insert(ByVal EntityObject As CLS_EntradaSalidaInfo) As Integer
-            Try
-                If EntityObject IsNot Nothing Then
-                    Dim Campos As New List(Of CLS_FieldValues)
-                    With EntityObject
-                        Campos.Add(New CLS_FieldValues("Clave", .Clave, ModEnums.FieldType.Texto))
-                        Campos.Add(New CLS_FieldValues("Descripcion", .Descripcion, ModEnums.FieldType.Texto))
-                    End With
-                    Return Functions.InsertinBook(BookName, Campos, Nothing, CONFIG.SystemConnectionString)
-                Else
-                    Throw New Exception("No recibí el parámetro de Entrada o Salida.")
-                End If
-            Catch ex As Exception
-                Dim msg As String = String.Format("CLS_EntradaSalidaDAL.Insert: {0}", ex.Message)
-                Console.WriteLine(msg)
-                Throw New Exception(msg)
-            End Try
+            Return Insert(EntityObject, CONFIG.SystemConnectionString)
         End Function
 
         Public Function Insert(ByVal EntityObject As CLS_EntradaSalidaInfo, ByVal ConnString As String) As Integer
@@ -84,23 +69,7 @@ Namespace InventCore.DataLayer
         End Function
 
         Public Function Update(ByVal EntityObject As CLS_EntradaSalidaInfo) As Integer
-            Try
-                If EntityObject IsNot Nothing Then
-                    Dim Campos As New List(Of CLS_FieldValues)
-                    With EntityObject
-                        Campos.Add(New CLS_FieldValues("num_doc", .Id, ModEnums.FieldType.Numerico))
-                        Campos.Add(New CLS_FieldValues("Clave", .Clave, ModEnums.FieldType.Texto))
-                        Campos.Add(New CLS_FieldValues("Descripcion", .Descripcion, ModEnums.FieldType.Texto))
-                    End With
-                    Return Functions.UpdateinBook(BookName, Campos, Nothing, EntityObject.Id, CONFIG.SystemConnectionString)
-                Else
-                    Throw New Exception("No recibí el parámetro de Entrada o Salida.")
-                End If
-            Catch ex As Exception
-                Dim msg As String = String.Format("CLS_EntradaSalidaDAL.Update: {0}", ex.Message)
-                Console.WriteLine(msg)
-                Throw New Exception(msg)
-            End Try
+            Return Update(EntityObject, CONFIG.SystemConnectionString)
         End Function
 
         Public Function Update(ByVal EntityObject As CLS_EntradaSalidaInfo, ByVal ConnString As String) As Integer

@@ -46,25 +46,6 @@ Namespace InventCore.DataLayer
 
 #Region "Insert / Update"
 
-        Public Function Insert(ByVal EntityObject As CLS_UnidadEmpaqueInfo) As Integer
-            Try
-                If EntityObject IsNot Nothing Then
-                    Dim Campos As New List(Of CLS_FieldValues)
-                    With EntityObject
-                        Campos.Add(New CLS_FieldValues("Clave", .Clave, ModEnums.FieldType.Texto))
-                        Campos.Add(New CLS_FieldValues("Descripcion", .Descripcion, ModEnums.FieldType.Texto))
-                    End With
-                    Return Functions.InsertinBook(BookName, Campos, Nothing, CONFIG.SystemConnectionString)
-                Else
-                    Throw New Exception("No recibí el parámetro de Unidad de Empaque.")
-                End If
-            Catch ex As Exception
-                Dim msg As String = String.Format("CLS_UnidadEmpaqueDAL.Insert: {0}", ex.Message)
-                Console.WriteLine(msg)
-                Throw New Exception(msg)
-            End Try
-        End Function
-
         Public Function Insert(ByVal EntityObject As CLS_UnidadEmpaqueInfo, ByVal ConnString As String) As Integer
             Try
                 If EntityObject IsNot Nothing Then
@@ -79,26 +60,6 @@ Namespace InventCore.DataLayer
                 End If
             Catch ex As Exception
                 Dim msg As String = String.Format("CLS_UnidadEmpaqueDAL.Insert: {0}", ex.Message)
-                Console.WriteLine(msg)
-                Throw New Exception(msg)
-            End Try
-        End Function
-
-        Public Function Update(ByVal EntityObject As CLS_UnidadEmpaqueInfo) As Integer
-            Try
-                If EntityObject IsNot Nothing Then
-                    Dim Campos As New List(Of CLS_FieldValues)
-                    With EntityObject
-                        Campos.Add(New CLS_FieldValues("num_doc", .Id, ModEnums.FieldType.Numerico))
-                        Campos.Add(New CLS_FieldValues("Clave", .Clave, ModEnums.FieldType.Texto))
-                        Campos.Add(New CLS_FieldValues("Descripcion", .Descripcion, ModEnums.FieldType.Texto))
-                    End With
-                    Return Functions.UpdateinBook(BookName, Campos, Nothing, EntityObject.Id, CONFIG.SystemConnectionString)
-                Else
-                    Throw New Exception("No recibí el parámetro de Unidad de Empaque.")
-                End If
-            Catch ex As Exception
-                Dim msg As String = String.Format("CLS_UnidadEmpaqueDAL.Update: {0}", ex.Message)
                 Console.WriteLine(msg)
                 Throw New Exception(msg)
             End Try
