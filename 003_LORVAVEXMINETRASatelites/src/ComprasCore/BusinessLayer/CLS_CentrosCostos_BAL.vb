@@ -14,14 +14,14 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Clave!", "CentroCosto!", "CtaContable")
-                Return EstructuraLibro(AssemblyName, BookName, "Centros de Costo", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Centros de Costo", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_CentrosCostos_BAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
         End Function
 
         Public Function GetOrCreateDefaultSubSet() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Centros de Costo", True)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Centros de Costo")
         End Function
 
     End Class

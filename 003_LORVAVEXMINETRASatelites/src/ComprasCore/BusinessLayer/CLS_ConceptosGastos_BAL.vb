@@ -14,14 +14,14 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Descripcion!", "CuentaContable", "CtaContableRetIVA", "CtaContableRetISR")
-                Return EstructuraLibro(AssemblyName, BookName, "Conceptos de Gasto", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Conceptos de Gasto", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_ConceptosGastos_BAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
         End Function
 
         Public Function GetOrCreateDefaultSubSet() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Conceptos de Gasto", True)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Conceptos de Gasto")
         End Function
 
     End Class

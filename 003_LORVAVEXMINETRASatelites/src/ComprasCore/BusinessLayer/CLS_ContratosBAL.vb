@@ -14,14 +14,14 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Clave!", "Contrato!", "Descripcion")
-                Return EstructuraLibro(AssemblyName, BookName, "Contratos", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Contratos", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_ContratosBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
         End Function
 
         Public Function GetOrCreateDefaultSubSet() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Contratos", True)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Contratos")
         End Function
 
     End Class

@@ -16,7 +16,7 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Clave!", "Descripcion!")
-                Return EstructuraLibro(AssemblyName, BookName, "Estatus Documento Compras", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Estatus Documento Compras", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_EstatusBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
@@ -47,11 +47,11 @@ Namespace ComprasCore.BusinessLayer
         End Sub
 
         Public Function GetHelp_Estatus() As Integer
-            Return AyudaLibro(BookName, "Clave", "Descripcion")
+            Return InventCore.BusinessLayer.ModCatalogos.Ayuda(BookName, "Clave", "Descripcion")
         End Function
 
         Public Function GetOrCreateDefaultSubset() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Todos los Estatus", False)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Todos los Estatus", False)
         End Function
 
     End Class

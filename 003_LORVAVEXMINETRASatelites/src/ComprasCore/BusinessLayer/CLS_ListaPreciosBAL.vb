@@ -17,18 +17,18 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "ClaveProveedor!", "ClaveArticulo!", "PrecioArticulo:NUMERO!", "FechaCompra:FECHA")
-                Return EstructuraLibro(AssemblyName, BookName, "Lista de Precios Compras", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Lista de Precios Compras", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_ListaPreciosBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
         End Function
 
         Public Function GetHelp_ListaPrecios() As Integer
-            Return AyudaLibro(BookName, "ClaveArticulo", "ClaveProveedor", "PrecioArticulo")
+            Return InventCore.BusinessLayer.ModCatalogos.Ayuda(BookName, "ClaveArticulo", "ClaveProveedor", "PrecioArticulo")
         End Function
 
         Public Function GetOrCreateDefaultSubset() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Lista de Precios Compra", True)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Lista de Precios Compra")
         End Function
 
     End Class

@@ -33,7 +33,7 @@ Namespace ComprasCore.BusinessLayer
                              "REFDET1:NUMERO", "CantSurtir:NUMERO", "Existencia:NUMERO", "CantCompra:NUMERO", "Minimo:NUMERO", "Maximo:NUMERO",
                              "CantSalidas:NUMERO", "CantReqCompra:NUMERO", "DocSalida:NUMERO", "DocReqCompra:NUMERO", "DocReqAlmacen:NUMERO",
                              "CantReqAlmacen:NUMERO", "CantAutCompra:NUMERO", "FolioProveedor:NUMERO", "Autorizado:SINO")
-                Return EstructuraLibro(AssemblyName, BookName, "Órdenes de Compra", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Órdenes de Compra", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_OrdenesCompra_BAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
@@ -62,7 +62,7 @@ Namespace ComprasCore.BusinessLayer
                 Integrador.UsarAgenda = False
                 Integrador.Id = IntegradorBAL.Save(Integrador)
 
-                Dim Subset As CLS_SubsetInfo = SubsetLibro(BookName, "ORDENES DE COMPRA", True)
+                Dim Subset As CLS_SubsetInfo = InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "ORDENES DE COMPRA")
                 Dim SubConjunto As New CLS_SubConjuntosIntegradorInfo With {.IntegradorId = Integrador.Id, .SubconjuntoId = Subset.Id, .SubconjuntoName = Subset.Title}
                 Dim SubConjuntoBAL As New CLS_SubConjuntosIntegradorBAL
                 SubConjuntoBAL.Save(SubConjunto)

@@ -22,7 +22,7 @@ Namespace ComprasCore.BusinessLayer
                              "Serv_Parciales_Construccion", "Indicado_Documento", "SO", "HBL", "NombreEjecutivo", "OtraReferencia", "CteGasto")
                 AgregaCampos(Campos, "D"c, "RFCProveedor", "NoOC", "NoOP", "Cantidad:NUMERO", "Clave", "DescripcionD", "Unidad",
                              "Precio:NUMERO", "IVA", "Total")
-                Return EstructuraLibro(AssemblyName, BookName, "Órdenes de Pedido", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Órdenes de Pedido", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_OrdenesPedidosBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try

@@ -23,7 +23,7 @@ Namespace ComprasCore.BusinessLayer
                              "CtaContable", "ConGasto", "Rechazado:SINO", "MotivoRechazo")
                 AgregaCampos(Campos, "D"c, "Cantidad:NUMERO", "Codigo", "Descripcion", "Unidad", "PrecioUnitario:NUMERO", "PorcIVA:NUMERO",
                              "ValorIVA:NUMERO", "PorcIEPS:NUMERO", "ValorIEPS:NUMERO", "SubTotal:NUMERO")
-                Return EstructuraLibro(AssemblyName, BookName, "Partidas de Orden de Compra", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Partidas de Orden de Compra", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_Partidas_BAL.GetBookStructure: {0}", ex.Message), ex)
             End Try

@@ -16,7 +16,7 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Clave!", "Descripcion!")
-                Return EstructuraLibro(AssemblyName, BookName, "Prioridad Documento Compras", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Prioridad Documento Compras", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_PrioridadBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
@@ -44,11 +44,11 @@ Namespace ComprasCore.BusinessLayer
         End Sub
 
         Public Function GetHelp_Prioridad() As Integer
-            Return AyudaLibro(BookName, "Clave", "Descripcion")
+            Return InventCore.BusinessLayer.ModCatalogos.Ayuda(BookName, "Clave", "Descripcion")
         End Function
 
         Public Function GetOrCreateDefaultSubset() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Todas las Prioridades", False)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Todas las Prioridades", False)
         End Function
 
     End Class

@@ -20,7 +20,7 @@ Namespace ComprasCore.BusinessLayer
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Nombre!", "Modificable", "ControldePrecio", "TipodeDocumento:NUMERO!",
                              "Relacion1:NUMERO", "Relacion2:NUMERO", "NextFolio:NUMERO!", "GeneraPoliza")
-                Return EstructuraLibro(AssemblyName, BookName, "Tipo de Documento Compras", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Tipo de Documento Compras", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_TipoDocumentoBAL.GetBookStructure: {0}", ex.Message), ex)
             End Try
@@ -58,7 +58,7 @@ Namespace ComprasCore.BusinessLayer
         End Sub
 
         Public Function GetHelp_TipoDocumento() As Integer
-            Return AyudaLibro(BookName, "TipodeDocumento", "Nombre")
+            Return InventCore.BusinessLayer.ModCatalogos.Ayuda(BookName, "TipodeDocumento", "Nombre")
         End Function
 
         ''' <summary>
@@ -91,7 +91,7 @@ Namespace ComprasCore.BusinessLayer
         End Function
 
         Public Function GetOrCreateDefaultSubset() As CLS_SubsetInfo
-            Return SubsetLibro(BookName, "Todos los Tipos de Documento", False)
+            Return InventCore.BusinessLayer.ModCatalogos.SubsetCatalogo(BookName, "Todos los Tipos de Documento", False)
         End Function
 
     End Class

@@ -13,7 +13,7 @@ Namespace ComprasCore.BusinessLayer
             Try
                 Dim Campos As New CLS_Template_Field_Collection
                 AgregaCampos(Campos, "E"c, "Clave!", "TipoOrden!", "Descripcion")
-                Return EstructuraLibro(AssemblyName, BookName, "Tipos de Orden de Compra", Campos)
+                Return InventCore.BusinessLayer.ModCatalogos.Estructura(AssemblyName, BookName, "Tipos de Orden de Compra", Campos)
             Catch ex As Exception
                 Throw New Exception(String.Format("CLS_TiposOC_BAL.GetBookStructure: {0}", ex.Message), ex)
             End Try

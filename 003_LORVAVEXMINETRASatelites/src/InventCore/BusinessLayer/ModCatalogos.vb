@@ -58,7 +58,7 @@ Namespace InventCore.BusinessLayer
         ''' Returns the help "AYUDA-" &amp; BookName, creating it over Field1/Field2 of the header
         ''' table when missing. 0 when the book is not registered.
         ''' </summary>
-        Friend Function Ayuda(ByVal BookName As String, ByVal Field1 As String, ByVal Field2 As String) As Integer
+        Friend Function Ayuda(ByVal BookName As String, ByVal Field1 As String, ByVal Field2 As String, Optional ByVal Field3 As String = "") As Integer
             Dim Book As CLS_BookInfo = New CLS_Book().GetBook(BookName)
             If Book Is Nothing OrElse Book.Id <= 0 Then Return 0
             Dim Help As New CLS_TabEstInfo
@@ -70,6 +70,10 @@ Namespace InventCore.BusinessLayer
             Help.Field2 = Field2
             Help.Header1 = Field1
             Help.Header2 = Field2
+            If Field3 <> "" Then
+                Help.Field3 = Field3
+                Help.Header3 = Field3
+            End If
             Help.TableName = Book.HeaderTableName
             Help.Code = "AF4-" & Book.Id.ToString
             Help.Status = CLS_TabEstInfo.eStatus.Activo
@@ -99,7 +103,7 @@ Namespace InventCore.BusinessLayer
         ''' Returns the subset "SubSet-" &amp; BookName, creating it over the book when missing;
         ''' Nothing when the book is not registered.
         ''' </summary>
-        Friend Function SubsetCatalogo(ByVal BookName As String, ByVal Title As String) As CLS_SubsetInfo
+        Friend Function SubsetCatalogo(ByVal BookName As String, ByVal Title As String, Optional ByVal AllowNew As Boolean = True) As CLS_SubsetInfo
             Dim SubSetBAL As New CLS_SubSet
             Dim Subset As CLS_SubsetInfo = SubSetBAL.GetSubSetConfiguration("SubSet-" & BookName)
             If Subset IsNot Nothing Then Return Subset
@@ -107,7 +111,7 @@ Namespace InventCore.BusinessLayer
             If BookId <= 0 Then Return Nothing
             Subset = New CLS_SubsetInfo
             Subset.AllowEdit = True
-            Subset.AllowNew = True
+            Subset.AllowNew = AllowNew
             Subset.Code = "SubSet-" & BookName
             Subset.DisplayEmailButton = False
             Subset.DisplayExcelButton = True
