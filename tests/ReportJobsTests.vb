@@ -100,7 +100,7 @@ Public Class ReportJobsTests
     <InlineData("inv_GeneraPolizaSalida", "2001-03-01;2001-03-31;N;T4USER", "CUENTA,CARGO,ABONO", "T4-GASTO:12:0|T4-115:0:12|:5:0|T4-116:0:5")>
     <InlineData("COM_FormatoOC", "{OC}", "Codigo,Cantidad,SubTotal", "T4-A:8:16|T4-B:2:10")>
     <InlineData("COM_FormatoRC", "{RC}", "Codigo,Medida,Cantidad", "T4-A:PZA:3")>
-    <InlineData("COM_OCXFECHA", "2001-03-01;2001-03-31", "Codigo,Cantidad", "T4-A:8|T4-B:2")>
+    <InlineData("COM_OCXFECHA", "2001-03-01;2001-03-31", "Codigo,Cantidad,CantFaltante", "T4-A:8:8|T4-B:2:2")>
     <InlineData("COM_ReqEspeciales", "2001-03-01;2001-03-31;E", "Codigo,Cantidad", "T4-A:3")>
     Public Sub ReportShowsTheFiguresOfTheData(ByVal report As String, ByVal answers As String, ByVal columns As String, ByVal expected As String)
         Dim id = New CLS_ReportBAL().GetId(report)
