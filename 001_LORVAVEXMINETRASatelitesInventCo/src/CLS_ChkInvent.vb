@@ -1140,7 +1140,7 @@ Public Class CLS_ChkInvent
                 ' subset, reading .Id throws and the install rolls back, so every code here must
                 ' already be created by InsertaSubSetDefault.
                 Dim idMenuOptionDatosGenComp As Integer = oMenuBal.CreateMenuOption(idMenuConfigBasicaComp, "Datos generales", "", "SUBSET", SubSetBAL.GetSubSetConfiguration("SubSet-INV_Config_General").Id, Nothing, "", m_AssemblyCodeComp)
-                Dim idMenuOptionCatProvComp As Integer = oMenuBal.CreateMenuOption(idMenuConfigBasicaComp, "Catálogo de Proveedores", "", "INTEGRADOR", ConfigIntegrator.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyNameComp)
+                Dim idMenuOptionCatProvComp As Integer = oMenuBal.CreateMenuOption(idMenuConfigBasicaComp, "Catálogo de Proveedores", "", "INTEGRADOR", ConfigIntegrator.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCodeComp)
                 Dim idMenuOptionCatArticulosComp As Integer = oMenuBal.CreateMenuOption(idMenuConfigBasicaComp, "Catálogo de artículos", "", "SUBSET", SubSetBAL.GetSubSetConfiguration("SubSet-ARTICULOS").Id, Nothing, "", m_AssemblyCodeComp)
 
                 Dim idMenuConfigAvanzCop As Integer = oMenuBal.CreateMenuItem(idMenuConfigComp, "Configuración Avanzada", "", m_AssemblyCodeComp)
@@ -1215,10 +1215,10 @@ Public Class CLS_ChkInvent
                 Dim idMenuReportesBasicos As Integer = oMenuBal.CreateMenuItem(idMenuReportes, "Básicos", "", m_AssemblyCodeComp)
                 ' Report options resolve their Id by report name here, so the reports must already
                 ' exist by this point.
-                Dim idMenuOptionReportesReqxPriorComp As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Req. X Prioridad", "", "REPORTE", reportBal.GetId("COM_ReqEspeciales"), Nothing, "", "INVENT")
-                Dim idMenuOptionReportesFormatRC As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Formato de Req. Compra", "", "REPORTE", reportBal.GetId("COM_FormatoRC"), Nothing, "", "INVENT")
-                Dim idMenuOptionReportesFormatOC As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Formato de Orden de Compra", "", "REPORTE", reportBal.GetId("COM_FormatoOC"), Nothing, "", "INVENT")
-                Dim idMenuOptionReportesOCXFecha As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Ordenes de Compra X Fechas", "", "REPORTE", reportBal.GetId("COM_OCXFECHA"), Nothing, "", "INVENT")
+                Dim idMenuOptionReportesReqxPriorComp As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Req. X Prioridad", "", "REPORTE", reportBal.GetId("COM_ReqEspeciales"), Nothing, "", m_AssemblyCodeComp)
+                Dim idMenuOptionReportesFormatRC As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Formato de Req. Compra", "", "REPORTE", reportBal.GetId("COM_FormatoRC"), Nothing, "", m_AssemblyCodeComp)
+                Dim idMenuOptionReportesFormatOC As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Formato de Orden de Compra", "", "REPORTE", reportBal.GetId("COM_FormatoOC"), Nothing, "", m_AssemblyCodeComp)
+                Dim idMenuOptionReportesOCXFecha As Integer = oMenuBal.CreateMenuOption(idMenuReportesBasicos, "Ordenes de Compra X Fechas", "", "REPORTE", reportBal.GetId("COM_OCXFECHA"), Nothing, "", m_AssemblyCodeComp)
 
 
                 Dim idMenuProcessCOMP As Integer = oMenuBal.CreateMenuItem(idMenuComp, "Procesos", "", m_AssemblyCodeComp)
@@ -1267,10 +1267,10 @@ Public Class CLS_ChkInvent
                 Dim idMenuConfig As Integer = oMenuBAL.CreateMenuItem(idMenu, "Configuración", "", m_Assembly)
                 Dim idMenuInicializaSist As Integer = oMenuBAL.CreateMenuItem(idMenuConfig, "Inicializa Sistema", "", m_Assembly)
                 ' Only option here that launches through mDefaultExe.
-                Dim idMenuIniSist As Integer = oMenuBAL.CreateMenuOption(idMenuInicializaSist, "Asistente de configuracion Inicial", "", "EXE", String.Format("{0}", mDefaultExe), "&USR &PASS ASISTENTE", Nothing, "", m_AssemblyName)
+                Dim idMenuIniSist As Integer = oMenuBAL.CreateMenuOption(idMenuInicializaSist, "Asistente de configuracion Inicial", "", "EXE", String.Format("{0}", mDefaultExe), "&USR &PASS ASISTENTE", Nothing, "", m_Assembly)
                 Dim idMenuConfigBasica As Integer = oMenuBAL.CreateMenuItem(idMenuConfig, "Configuración Básica", "", m_Assembly)
                 Dim idMenuOptionDepartamentos As Integer = oMenuBAL.CreateMenuOption(idMenuConfigBasica, "Departamentos", "", "SUBSET", SubSetBAL.GetSubSetConfiguration("SubSet-INV_Departamentos").Id, Nothing, "", m_Assembly)
-                Dim idMenuOptionCatalProv As Integer = oMenuBAL.CreateMenuOption(idMenuConfigBasica, "Catálogo de Proveedores", "", "INTEGRADOR", ConfigIntegrator.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyName)
+                Dim idMenuOptionCatalProv As Integer = oMenuBAL.CreateMenuOption(idMenuConfigBasica, "Catálogo de Proveedores", "", "INTEGRADOR", ConfigIntegrator.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_Assembly)
 
                 Dim idMenuOptionGrupoArticulos As Integer = oMenuBAL.CreateMenuOption(idMenuConfigBasica, "Grupo de artículos", "", "SUBSET", SubSetBAL.GetSubSetConfiguration("SubSet-INV_Grupos").Id, Nothing, "", m_Assembly)
                 Dim idMenuOptionMarcaArticulos As Integer = oMenuBAL.CreateMenuOption(idMenuConfigBasica, "Marcas de artículos", "", "SUBSET", SubSetBAL.GetSubSetConfiguration("SubSet-INV_Marcas").Id, Nothing, "", m_Assembly)
