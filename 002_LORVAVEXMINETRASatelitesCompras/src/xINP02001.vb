@@ -16,16 +16,17 @@ Public Class xINP02001
         Try
             Me.Cursor = Cursors.WaitCursor
             ' Disabled so a second click cannot start another close while CierreDia runs; it is
-            ' never re-enabled because the form always closes below.
+            ' not re-enabled, and the form closes below once CierreDia completes.
             SimpleButton1.Enabled = False
             Dim blRep As New InventCore.BusinessLayer.CLS_BasicReportBAL
             blRep.CierreDia(DateEdit1.DateTime)
-        Finally
-            ' Runs even if CierreDia throws.
             Me.Cursor = Cursors.Default
             MessageBox.Show("Proceso Terminado.", "Cierre Terminado", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Me.Close()
+        Finally
+            ' Runs even if CierreDia throws.
+            Me.Cursor = Cursors.Default
         End Try
 
 
