@@ -337,7 +337,7 @@ Namespace ComprasCore.BusinessLayer
                     Dim idconfbas As Integer = cls_men.CreateMenuItem(idconfig, "Configuración Básica", "", m_AssemblyCodeComp)
                     Dim idmenu As Integer = cls_men.CreateMenuOption(idconfbas, "Datos generales", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-COM_Config_General").Id, Nothing, "", m_AssemblyCodeComp, "")
                     idmenu = cls_men.CreateMenuOption(idconfbas, "Departamentos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-INV_Departamentos").Id, Nothing, "", m_AssemblyCodeComp, "")
-                    idmenu = cls_men.CreateMenuOption(idconfbas, "Catálogo de Proveedores", "", "INTEGRADOR", mintSupplier.Id, PROCNASA.BusinessLayer.CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyName, "")
+                    idmenu = cls_men.CreateMenuOption(idconfbas, "Catálogo de Proveedores", "", "INTEGRADOR", mintSupplier.Id, PROCNASA.BusinessLayer.CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCodeComp, "")
                     idmenu = cls_men.CreateMenuOption(idconfbas, "Grupo de artículos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-INV_Grupos").Id, Nothing, "", m_AssemblyCodeComp, "")
                     idmenu = cls_men.CreateMenuOption(idconfbas, "Unidad y empaque", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-INV_UnidadEmpaque").Id, Nothing, "", m_AssemblyCodeComp, "")
                     idmenu = cls_men.CreateMenuOption(idconfbas, "Catálogo de artículos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-ARTICULOS").Id, Nothing, "", m_AssemblyCodeComp, "")
@@ -472,9 +472,15 @@ Namespace ComprasCore.BusinessLayer
                         ' warehouse requisition entries. If the INVENT menu has no such item,
                         ' nothing is added.
                         If dato.OptionName = "Salidas" Then
-                            Dim idreqalma As Integer = cls_men.CreateMenuItem(dato.Id, "Req. De Almacen", "", m_AssemblyCodeComp)
-                            Dim idmenu As Integer = cls_men.CreateMenuOption(idreqalma, "Req. De Almacen-Activos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-REQUISICION A ALMACEN-ACTIVOS").Id, PROCNASA.BusinessLayer.CLS_Image.ConvertImageToByteArray(My.Resources.Req_Almacen, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCodeComp, "")
-                            idmenu = cls_men.CreateMenuOption(idreqalma, "Históricos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-REQUISICION A ALMACEN-HISTORICOS").Id, Nothing, "", m_AssemblyCodeComp, "")
+                            Dim menuReq As New Estuder.EntityObjects.CLS_MenuInfo
+                            menuReq.ProgramCode = m_AssemblyCodeComp
+                            menuReq.ParentId = dato.Id
+                            Dim lstReq As List(Of Estuder.EntityObjects.CLS_MenuInfo) = cls_men.FindBy(menuReq)
+                            If lstReq Is Nothing OrElse lstReq.Count = 0 Then
+                                Dim idreqalma As Integer = cls_men.CreateMenuItem(dato.Id, "Req. De Almacen", "", m_AssemblyCodeComp)
+                                Dim idmenu As Integer = cls_men.CreateMenuOption(idreqalma, "Req. De Almacen-Activos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-REQUISICION A ALMACEN-ACTIVOS").Id, PROCNASA.BusinessLayer.CLS_Image.ConvertImageToByteArray(My.Resources.Req_Almacen, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCodeComp, "")
+                                idmenu = cls_men.CreateMenuOption(idreqalma, "Históricos", "", "SUBSET", mySubset.GetSubSetConfiguration("SubSet-REQUISICION A ALMACEN-HISTORICOS").Id, Nothing, "", m_AssemblyCodeComp, "")
+                            End If
                             Exit For
                         End If
                     Next
