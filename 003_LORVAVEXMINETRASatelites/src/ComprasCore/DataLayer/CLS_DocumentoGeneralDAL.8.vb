@@ -167,9 +167,9 @@ Namespace ComprasCore.DataLayer
                 ' Insert.
                 If ds IsNot Nothing AndAlso ds.Rows.Count > 0 Then
                     'UPDATE
-                    Update(EntityObject, ConnString)
+                    id = Update(EntityObject, ConnString)
                 Else
-                    Insert(EntityObject, ConnString)
+                    id = Insert(EntityObject, ConnString)
                 End If
                 result = id
             Catch ex As Exception
