@@ -62,9 +62,9 @@ Namespace ComprasCore.DataLayer
             Dim entitiesList As New List(Of CLS_EstatusInfo)
 
             Try
-                ' This reads the HeaderTableName constant directly instead of resolving the name
-                ' from the book as GetEntityObject does.
-                Dim _DT As DataTable = DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0}", HeaderTableName), PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+                ' This resolves the header table name from the book, as GetEntityObject does.
+                Dim _strHeaderTableName As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+                Dim _DT As DataTable = DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0}", _strHeaderTableName), PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
                 If _DT IsNot Nothing AndAlso _DT.Rows.Count > 0 Then
                     For i As Integer = 0 To _DT.Rows.Count - 1
                         Dim EntityObject As New CLS_EstatusInfo
@@ -223,9 +223,9 @@ Namespace ComprasCore.DataLayer
                 If _DT IsNot Nothing AndAlso _DT.Rows.Count > 0 Then
                     ' An existing row keeps its num_doc. The insert branch does not send Id, so a
                     ' new copy's num_doc comes from the target book.
-                    Update(EntityObject, ConnString)
+                    id_doc = Update(EntityObject, ConnString)
                 Else
-                    Insert(EntityObject, ConnString)
+                    id_doc = Insert(EntityObject, ConnString)
                 End If
             Catch ex As Exception
                 Dim msgErr As String = String.Format("CLS_EstatusDAL.Replicate: {0}", ex.Message)
