@@ -183,8 +183,8 @@ Namespace ComprasCore.DataLayer
                         If Not IsDBNull(Row.Item("TipoCambio")) Then .TipoCambio = CType(Row.Item("TipoCambio"), Double)
                         ' Lines are loaded only for a positive order number. A row whose Num_Doc
                         ' is NULL, zero or negative leaves Detalle at whatever the entity sets by
-                        ' default. GetDetalle itself returns Nothing both when an order has no
-                        ' lines and when the query fails, so Detalle can be Nothing after a load.
+                        ' default. GetDetalle itself returns Nothing when an order has no lines,
+                        ' so Detalle can be Nothing after a load.
                         If .Id > 0 Then .Detalle = GetDetalle(.Id)
                     End With
                 End If
@@ -473,7 +473,7 @@ Namespace ComprasCore.DataLayer
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("partida7", COM_OrdenesCompraInfo.partida7, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TypeInteger))
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("TOT_SubTotal", COM_OrdenesCompraInfo.TOT_SubTotal, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TypeNumeric))
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("Activo", COM_OrdenesCompraInfo.Activo, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TypeBoolean))
-                        UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("NumProveedor", COM_OrdenesCompraInfo.NumProveedor))
+                        UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("NumProveedor", COM_OrdenesCompraInfo.NumProveedor, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TypeNumeric))
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("Fecha_OC", COM_OrdenesCompraInfo.FechaOC, CoreFoundation.eBOOK.DataLayer.ModEnums.FieldType.TypeDateTime))
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("ConceptoGasto", COM_OrdenesCompraInfo.ConceptoGasto))
                         UpdatedValues.Add(New CoreFoundation.Common.DataLayer.CLS_FieldValues("CentroCosto", COM_OrdenesCompraInfo.CentroCosto))
@@ -590,8 +590,8 @@ Namespace ComprasCore.DataLayer
             Try
 
                 ' If the book catalog gave no detail table name, Sql stays empty. It is still sent
-                ' to ExecuteDatatable below, and whatever that does with empty text ends in one of
-                ' the Nothing returns.
+                ' to ExecuteDatatable below, and whatever that does with empty text ends in a
+                ' Nothing return or in the error rethrown by the Catch.
                 If Not String.IsNullOrEmpty(DetailTableName) Then
                     Sql = String.Format("SELECT * FROM {0} WHERE NUM_DOC={1}", DetailTableName, Id)
                 End If
@@ -613,9 +613,11 @@ Namespace ComprasCore.DataLayer
                 End If
 
             Catch ex As Exception
-                ' Any failure in the query or in mapping yields Nothing, the same as "no lines".
-                ' The error is neither logged nor rethrown, so callers cannot tell the two apart.
-                Return Nothing
+                ' Any failure in the query is logged and rethrown, so callers can tell it apart
+                ' from "no lines".
+                Dim strError As [String] = String.Format("CLS_COM_OrdenesCompra_DAL.GetDetalle: {0}", ex.Message)
+                Console.WriteLine(strError)
+                Throw New Exception(strError)
             End Try
 
             Return Nothing
