@@ -104,10 +104,10 @@ Public Class CLS_Partidas_DAL
                     If Not IsDBNull(Row("ConGasto")) Then .ConGasto = Row("ConGasto")
                     If Not IsDBNull(Row("Rechazado")) Then .Rechazado = Row("Rechazado")
                     If Not IsDBNull(Row("MotivoRechazo")) Then .MotivoRechazo = Row("MotivoRechazo")
-                    ' Details are fetched only for a positive Id. GetDetalle returns Nothing both
-                    ' when there are no detail rows and when the read fails, so Detalles can be
-                    ' Nothing after loading. Insert and Update iterate it without a check.
-                    If .Id > 0 Then .Detalles = GetDetalle(.Id)
+                    ' Details are fetched only for a positive Id. GetDetalle returns Nothing when
+                    ' there are no detail rows, so an empty list is stored instead, because Insert
+                    ' and Update iterate it without a check.
+                    If .Id > 0 Then .Detalles = If(GetDetalle(.Id), New List(Of CLS_PartidaDET_Info))
                 End With
             End If
             Return TmpEntity
@@ -301,7 +301,7 @@ Public Class CLS_Partidas_DAL
 		Try
             Dim CmdText As String = String.Empty
             ' CmdText stays empty when the constructor resolved no detail table name. The catch
-            ' below turns any failure from running it into Nothing.
+            ' below rethrows any failure from running it.
             If String.IsNullOrEmpty(Me.DetailTableName) = False Then CmdText = $"SELECT * FROM {Me.DetailTableName} WHERE NUM_DOC={Id}"
             Dim DT As DataTable = SqlHelper.ExecuteDatatable(CmdText, Me.ConnectionString)
 			If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
@@ -316,9 +316,9 @@ Public Class CLS_Partidas_DAL
                 Return ListEntity
             End If
         Catch ex As Exception
-            ' Any exception here, including one from the query, yields Nothing. That is the same
-            ' value returned when no detail rows exist.
-            Return Nothing
+            Dim Msg As String = $"CLS_COM_Partidas_DAL.GetDetalle: {ex.Message}"
+            Console.WriteLine(Msg)
+            Throw New Exception(Msg)
         End Try
         Return Nothing
     End Function
