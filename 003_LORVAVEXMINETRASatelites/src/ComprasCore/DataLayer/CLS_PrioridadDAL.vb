@@ -168,14 +168,13 @@ Namespace ComprasCore.DataLayer
                 ' runs on the target database, not the system one.
                 Dim dtResult As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HeaderTable, EntityObject.Id), ConnString)
                 If Not dtResult Is Nothing AndAlso dtResult.Rows.Count > 0 Then
-                    Update(EntityObject, ConnString)
+                    res = Update(EntityObject, ConnString)
                 Else
                     ' Insert sends only Clave and Descripcion, so the new row's num_doc is
                     ' whatever InsertinBook assigns there, not EntityObject.Id.
-                    Insert(EntityObject, ConnString)
+                    res = Insert(EntityObject, ConnString)
                 End If
-                ' res is never reassigned, so this always returns 0 whatever Update or Insert
-                ' returned.
+                ' res holds whatever Update or Insert returned.
                 Return res
             Catch ex As Exception
                 Dim errMessage As String = String.Format("CLS_PrioridadDAL.Replicate: {0}", ex.Message)
