@@ -30,8 +30,8 @@ Public Class CLS_TipoDocumentoDAL
                 objEntidad.Modificable = dtResults.Rows(0)("Modificable")
                 objEntidad.ControldePrecio = dtResults.Rows(0)("ControldePrecio")
                 objEntidad.TipodeDocumento = dtResults.Rows(0)("TipodeDocumento")
-                objEntidad.Relacion1 = dtResults.Rows(0)("Relacion1")
-                objEntidad.Relacion2 = dtResults.Rows(0)("Relacion2")
+                objEntidad.Relacion1 = IIf(IsDBNull(dtResults.Rows(0)("Relacion1")), 0, dtResults.Rows(0)("Relacion1"))
+                objEntidad.Relacion2 = IIf(IsDBNull(dtResults.Rows(0)("Relacion2")), 0, dtResults.Rows(0)("Relacion2"))
                 objEntidad.NextFolio = dtResults.Rows(0)("NextFolio")
                 objEntidad.GeneraPoliza = dtResults.Rows(0)("GeneraPoliza")
             End If
@@ -237,10 +237,10 @@ Public Class CLS_TipoDocumentoDAL
 
             'Si hay objeto entonces hace un UPDATE
             If Not dtResults Is Nothing AndAlso dtResults.Rows.Count > 0 Then
-                Me.Update(EntityObject, ConnString)
+                iResult = Me.Update(EntityObject, ConnString)
             Else
                 'Inserta nuevo objeto en la base
-                Me.Insert(EntityObject, ConnString)
+                iResult = Me.Insert(EntityObject, ConnString)
             End If
 
             'Regresa el resultado
