@@ -307,7 +307,7 @@ Namespace InventCore.BusinessLayer
             loNewField.Letter = ""
             loNewField.Read_Only = False
             loNewField.SectionType = "E"
-            loNewField.TabIndex = 60
+            loNewField.TabIndex = 85
             loNewField.Width = 112
             loFieldCol.Add(loNewField)
 
@@ -605,11 +605,9 @@ Namespace InventCore.BusinessLayer
             oEntity1.Description = "AYUDA-eDepartamentos"
             olist1 = oBAL.FindBy(oEntity1)
 
-            If olist1 IsNot Nothing AndAlso olist1.Count > 0 Then
+            If olist IsNot Nothing AndAlso olist.Count > 0 Then
                 loNewField.HelpId = olist(0).Id
             End If
-
-            loFieldCol.Add(loNewField)
 
             ' This field defaults to "N". AyudaConfigGeneral attaches the SiNo help to it, and the
             ' seed row writes the same "N".
