@@ -307,7 +307,7 @@ Public Class CLS_DepartamentoBAL
                 FilterId = TemplateFilters(0).FilterId
             Else
                 NewFilter.TemplateId = TemplateId
-                NewFilter.FilterSelection = "[Clave] = " & CveDepto
+                NewFilter.FilterSelection = "[Clave] = '" & CveDepto & "'"
                 Dim NewFilterDet As New CoreFoundation.eBook.BusinessLayer.CLS_TemplateFilters_Detail
                 ' The single detail row compares Clave against CveDepto through the variable
                 ' @ftro1, with CveDepto as its default value.
