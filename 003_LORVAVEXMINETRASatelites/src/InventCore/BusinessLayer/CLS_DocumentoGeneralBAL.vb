@@ -1580,6 +1580,8 @@ Namespace InventCore.BusinessLayer
                         Descuento.Hide = True
                         Prov.Hide = True
                         NombreProveedor.Hide = True
+                        Prov.isMandatory = False
+                        NombreProveedor.isMandatory = False
                         ' A sale replaces the supplier with the customer. RFCCliente and RSCliente
                         ' were hidden and optional in the base template and become visible and
                         ' mandatory only in this view.
