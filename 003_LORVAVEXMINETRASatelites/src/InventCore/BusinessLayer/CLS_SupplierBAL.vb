@@ -275,9 +275,9 @@ Namespace InventCore.BusinessLayer
                     existingIntegrador.Clave = IntegradorName
                     existingIntegrador.Descripcion = "Integrador default del sistema para ver los Proveedores."
                     existingIntegrador.Nombre = "Integrador Proveedores"
-                    existingIntegrador.ScheduleId = agendaSistema.Id
+                    existingIntegrador.ScheduleId = If(agendaSistema IsNot Nothing, agendaSistema.Id, 0)
 
-                    existingIntegrador.UsarAgenda = True
+                    existingIntegrador.UsarAgenda = agendaSistema IsNot Nothing
 
                     ' The saved Id is written back because the subset and tab rows below link to
                     ' the integrator through it.
@@ -348,7 +348,7 @@ Namespace InventCore.BusinessLayer
 
                         Dim pestanas = pestanasBal.FindBy(_Pestania)
 
-                        If pestanas Is Nothing OrElse pestanas.Count <= 1 Then
+                        If pestanas Is Nothing OrElse pestanas.Count <= 0 Then
                             _Pestania.BookId = SupplierConfigBookId
                             _Pestania.IdConfiguracion = existingIntegrador.Id
                             _Pestania.OrderIndex = 2
