@@ -492,8 +492,8 @@ Namespace InventCore.DataLayer
 
                 ' This point is reached when no deserialized project has an Id equal to the
                 ' warehouse project's Clave. No document is saved, the transfer status does not
-                ' change, and -1 is still returned.
-                Return -1
+                ' change, and 0 is returned.
+                Return 0
             Catch ex As Exception
                 ' Callers receive a plain Exception whose message carries the method name. The
                 ' original exception is not attached as InnerException.
