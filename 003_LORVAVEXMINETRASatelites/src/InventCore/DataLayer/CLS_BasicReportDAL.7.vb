@@ -72,7 +72,7 @@ Namespace InventCore.DataLayer
                         .FilterName = "@FHAFIN"
                         .FilterPrompt = "Fecha Final"
                         .FieldType = "FECHA"
-                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial
+                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaFinal
                         .CompareOperator = "="
 
                     End With
@@ -190,7 +190,7 @@ Namespace InventCore.DataLayer
                         .FilterName = "@FHAFIN"
                         .FilterPrompt = "Fecha Final"
                         .FieldType = "FECHA"
-                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial
+                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaFinal
                         .CompareOperator = "="
 
                     End With
@@ -332,7 +332,7 @@ Namespace InventCore.DataLayer
                         .FilterName = "@FHAFIN"
                         .FilterPrompt = "Fecha Final"
                         .FieldType = "FECHA"
-                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial
+                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaFinal
                         .CompareOperator = "="
 
                     End With
@@ -493,7 +493,7 @@ Namespace InventCore.DataLayer
                         .FilterName = "@FHAFIN"
                         .FilterPrompt = "Fecha Final"
                         .FieldType = "FECHA"
-                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial
+                        .EnvironmentVariable = CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaFinal
                         .CompareOperator = "="
 
                     End With

@@ -58,6 +58,8 @@ Namespace LORVAVEX.MINETRA.WinForms.eBook
                     Return Date.Today
                 Case CLS_ReportQuestionInfo.eEnvironmentVariable.StartOfMonth, CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial
                     Return New Date(Date.Today.Year, Date.Today.Month, 1)
+                Case CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaFinal
+                    Return New Date(Date.Today.Year, Date.Today.Month, 1).AddMonths(1).AddDays(-1)
             End Select
             If String.Equals(q.FieldType, "FECHA", StringComparison.OrdinalIgnoreCase) Then Return Date.Today
             Return ""

@@ -38,6 +38,7 @@ Namespace LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
             FechaActual = 3
             StartOfMonth = 4
             PeriodoFechaInicial = 5
+            PeriodoFechaFinal = 6
         End Enum
 
         Public Property FilterName As String = ""
