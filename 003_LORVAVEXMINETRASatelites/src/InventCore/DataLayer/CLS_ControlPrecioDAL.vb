@@ -166,9 +166,9 @@ Public Class CLS_ControlPrecioDAL
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 ' The ConnString overloads are required here; the one-argument versions write to
                 ' CONFIG.SystemConnectionString instead.
-                Update(EntityObject, ConnString)
+                Id = Update(EntityObject, ConnString)
             Else
-                Insert(EntityObject, ConnString)
+                Id = Insert(EntityObject, ConnString)
             End If
 
             Return Id
