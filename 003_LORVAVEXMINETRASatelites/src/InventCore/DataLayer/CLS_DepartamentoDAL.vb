@@ -86,7 +86,7 @@ Public Class CLS_DepartamentoDAL
         Dim _cls_DepartamentoInfo As CLS_DepartamentoInfo
 
         Try
-            Dim TableName As String = GetHeaderTableName(BookName, CONFIG.SystemConnectionString)
+            Dim TableName As String = GetHeaderTableName(BookName, connString)
             Dim Query As String = String.Format("Select * from {0} where num_doc > 0 and {1}", TableName, filtro)
 
             Dim dt As DataTable = DataAccess.SqlHelper.ExecuteDatatable(Query, connString)
@@ -227,8 +227,9 @@ Public Class CLS_DepartamentoDAL
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 EntityObject.Id = CInt(dt.Rows(0)("num_doc"))
                 Update(EntityObject, ConnString)
+                resultId = EntityObject.Id
             Else
-                Insert(EntityObject, ConnString)
+                resultId = Insert(EntityObject, ConnString)
             End If
 
             _result = resultId
