@@ -70,7 +70,7 @@ Public Class CLS_GrupoArticuloDAL
             End If
             ' The detail query filters on GrupoArticuloInfo.Id, not on Num_Doc. The num_doc>0
             ' condition means an Id of 0 or less matches no detail rows.
-            dt = SqlHelper.ExecuteDatatable(String.Format("select * from {0} where (num_doc>0) and (num_doc={1})", DetailTableName, GrupoArticuloInfo.Id), _
+            dt = SqlHelper.ExecuteDatatable(String.Format("select * from {0} where (num_doc>0) and (num_doc={1})", DetailTable, GrupoArticuloInfo.Id), _
                                         CONFIG.SystemConnectionString)
             Dim lstDepartento As New List(Of CLS_GrupoArticuloDETInfo)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -332,10 +332,10 @@ Public Class CLS_GrupoArticuloDAL
                 ' This overwrites the caller's EntityObject.Id. After the call it holds the target
                 ' database's num_doc, not the source one.
                 EntityObject.Id = dt.Rows(0).Item("num_doc")
-                ' The integer results of Update and Insert are not passed on.
-                Update(EntityObject, ConnString)
+                ' The integer results of Update and Insert are passed on as the result.
+                ldocumentID = Update(EntityObject, ConnString)
             Else
-                Insert(EntityObject, ConnString)
+                ldocumentID = Insert(EntityObject, ConnString)
             End If
             fResult = ldocumentID
 
