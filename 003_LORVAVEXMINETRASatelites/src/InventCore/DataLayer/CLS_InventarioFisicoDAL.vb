@@ -280,11 +280,11 @@ Public Class CLS_InventarioFisicoDAL
             ' Existence is decided only by a header with the same num_doc in the target; matching
             ' detail lines are not checked.
             If Not vDataTable Is Nothing AndAlso vDataTable.Rows.Count > 0 Then
-                Update(EntityObject, ConnString)
+                vResult = Update(EntityObject, ConnString)
             Else
                 ' This path goes through Insert, which does not send Id, while the Update path
                 ' sends it as num_doc.
-                Insert(EntityObject, ConnString)
+                vResult = Insert(EntityObject, ConnString)
             End If
             Return vResult
         Catch ex As Exception
