@@ -46,6 +46,7 @@ Namespace InventCore.DataLayer
                 lst.Add(New CLS_FieldValues("Localidad", SupplierInfo.Localidad))
                 lst.Add(New CLS_FieldValues("Municipio", SupplierInfo.Municipio))
                 lst.Add(New CLS_FieldValues("NoExterior", SupplierInfo.NoExterior))
+                lst.Add(New CLS_FieldValues("NoInterior", SupplierInfo.NoInterior))
                 lst.Add(New CLS_FieldValues("NombreComercial", SupplierInfo.NombreComercial))
                 lst.Add(New CLS_FieldValues("Pais", SupplierInfo.Pais))
                 lst.Add(New CLS_FieldValues("RazonSocial", SupplierInfo.RazonSocial))
@@ -94,6 +95,7 @@ Namespace InventCore.DataLayer
                         Lst.Add(New CLS_FieldValues("Localidad", .Localidad))
                         Lst.Add(New CLS_FieldValues("Municipio", .Municipio))
                         Lst.Add(New CLS_FieldValues("NoExterior", .NoExterior))
+                        Lst.Add(New CLS_FieldValues("NoInterior", .NoInterior))
                         Lst.Add(New CLS_FieldValues("NombreComercial", .NombreComercial))
                         Lst.Add(New CLS_FieldValues("Pais", .Pais))
                         Lst.Add(New CLS_FieldValues("RazonSocial", .RazonSocial))
@@ -137,6 +139,7 @@ Namespace InventCore.DataLayer
                 lst.Add(New CLS_FieldValues("Localidad", SupplierInfo.Localidad))
                 lst.Add(New CLS_FieldValues("Municipio", SupplierInfo.Municipio))
                 lst.Add(New CLS_FieldValues("NoExterior", SupplierInfo.NoExterior))
+                lst.Add(New CLS_FieldValues("NoInterior", SupplierInfo.NoInterior))
                 lst.Add(New CLS_FieldValues("NombreComercial", SupplierInfo.NombreComercial))
                 lst.Add(New CLS_FieldValues("Pais", SupplierInfo.Pais))
                 lst.Add(New CLS_FieldValues("RazonSocial", SupplierInfo.RazonSocial))
@@ -180,6 +183,7 @@ Namespace InventCore.DataLayer
                             Lst.Add(New CLS_FieldValues("Localidad", .Localidad))
                             Lst.Add(New CLS_FieldValues("Municipio", .Municipio))
                             Lst.Add(New CLS_FieldValues("NoExterior", .NoExterior))
+                            Lst.Add(New CLS_FieldValues("NoInterior", .NoInterior))
                             Lst.Add(New CLS_FieldValues("NombreComercial", .NombreComercial))
                             Lst.Add(New CLS_FieldValues("Pais", .Pais))
                             Lst.Add(New CLS_FieldValues("RazonSocial", .RazonSocial))
@@ -549,9 +553,9 @@ Namespace InventCore.DataLayer
                     EntityObject.Id = oDt.Rows(0).Item("num_doc")
                     ' An existing RFC is updated in place, so repeated replication does not add
                     ' duplicate rows for the same RFC.
-                    Update(EntityObject, ConnString)
+                    lRes = Update(EntityObject, ConnString)
                 Else
-                    Insert(EntityObject, ConnString)
+                    lRes = Insert(EntityObject, ConnString)
                 End If
             Catch ex As Exception
                 Dim sMsg As String = String.Format("CLS_DepartamentoDAL.Replicate: {0}", ex.Message)
