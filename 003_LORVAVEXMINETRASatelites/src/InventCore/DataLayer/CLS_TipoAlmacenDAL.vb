@@ -186,11 +186,11 @@ Public Class CLS_TipoAlmacenDAL
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 ' Errors from Update or Insert are wrapped twice, e.g.
                 ' "CLS_TipoAlmacenDAL.Replicate: CLS_TipoAlmacenDAL.Update: <message>".
-                Update(EntityObject, ConnString)
+                RowsAffected = Update(EntityObject, ConnString)
             Else
                 ' Insert sends no num_doc, so the number the copy gets is not taken from
                 ' EntityObject.Id on this path.
-                Insert(EntityObject, ConnString)
+                RowsAffected = Insert(EntityObject, ConnString)
             End If
             Return RowsAffected
         Catch ex As Exception
