@@ -185,11 +185,11 @@ Public Class CLS_TipoDescuentoDAL
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 ' A failure below is wrapped twice, e.g. "CLS_TipoDescuentoDAL.Replicate:
                 ' CLS_TipoDescuentoDAL.Update: <message>".
-                Update(EntityObject, ConnString)
+                RowsAffected = Update(EntityObject, ConnString)
             Else
                 ' Insert does not send num_doc, so on this path the copy's number is not set from
                 ' EntityObject.Id.
-                Insert(EntityObject, ConnString)
+                RowsAffected = Insert(EntityObject, ConnString)
             End If
             Return RowsAffected
         Catch ex As Exception
