@@ -50,8 +50,8 @@ Namespace InventCore.DataLayer
                         .Modificable = DT.Rows(0)("Modificable")
                         .ControldePrecio = DT.Rows(0)("ControldePrecio")
                         .TipodeDocumento = DT.Rows(0)("TipodeDocumento")
-                        .Relacion1 = DT.Rows(0)("Relacion1")
-                        .Relacion2 = DT.Rows(0)("Relacion2")
+                        .Relacion1 = IIf(IsDBNull(DT.Rows(0)("Relacion1")), 0, DT.Rows(0)("Relacion1"))
+                        .Relacion2 = IIf(IsDBNull(DT.Rows(0)("Relacion2")), 0, DT.Rows(0)("Relacion2"))
                         .NextFolio = DT.Rows(0)("NextFolio")
                         .GeneraPoliza = DT.Rows(0)("GeneraPoliza")
                     End If
@@ -332,10 +332,10 @@ Namespace InventCore.DataLayer
                 Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", tableName, EntityObject.Id), ConnString)
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
                     'entonces lo actualizamos
-                    Update(EntityObject, ConnString)
+                    Resultado = Update(EntityObject, ConnString)
                 Else
                     'aqui es directamente una inserción
-                    Insert(EntityObject, ConnString)
+                    Resultado = Insert(EntityObject, ConnString)
                 End If
 
                 Replicate = Resultado
