@@ -41,8 +41,8 @@ Namespace InventCore.DataLayer
                     FInfo.Almacen = IIf(IsDBNull(dtTraspaso.Rows(0)("Almacen")), "", dtTraspaso.Rows(0)("Almacen"))
                     FInfo.Estatus = IIf(IsDBNull(dtTraspaso.Rows(0)("Estatus")), 0, dtTraspaso.Rows(0)("Estatus"))
                     FInfo.DocEntada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
-                    FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), 0, dtTraspaso.Rows(0)("Observaciones1"))
-                    FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), 0, dtTraspaso.Rows(0)("Observaciones2"))
+                    FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), "", dtTraspaso.Rows(0)("Observaciones1"))
+                    FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), "", dtTraspaso.Rows(0)("Observaciones2"))
                 End If
                 SQL = String.Format("select * from {0} where (num_doc>0)and(num_doc={1})", DetailTable, Num_Doc)
                 dtTraspaso = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(SQL, LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
@@ -202,8 +202,8 @@ Namespace InventCore.DataLayer
                     FInfo.Almacen = IIf(IsDBNull(dtTraspaso.Rows(0)("Almacen")), "", dtTraspaso.Rows(0)("Almacen"))
                     FInfo.Estatus = IIf(IsDBNull(dtTraspaso.Rows(0)("Estatus")), 0, dtTraspaso.Rows(0)("Estatus"))
                     FInfo.DocEntada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
-                    FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), 0, dtTraspaso.Rows(0)("Observaciones1"))
-                    FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), 0, dtTraspaso.Rows(0)("Observaciones2"))
+                    FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), "", dtTraspaso.Rows(0)("Observaciones1"))
+                    FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), "", dtTraspaso.Rows(0)("Observaciones2"))
                 End If
                 ' Rows with num_doc 0 or below never load. A Num_Doc of 0 or less therefore always
                 ' gives an empty detail list, even if such rows exist.
