@@ -164,8 +164,8 @@ Namespace DataLayer
                 End If
                 Return Result
             Catch ex As Exception
-                ' Errors from GetDetalle never reach this catch because it swallows its own. Only
-                ' header mapping failures do.
+                ' Errors from GetDetalle reach this catch too, along with header mapping
+                ' failures.
                 Dim msg As String = String.Format("CLS_COM_OrdenesCompra_DAL.GetEntityObject: {0}", ex.Message)
                 Console.WriteLine(msg)
                 Throw New Exception(msg)
@@ -500,14 +500,13 @@ Namespace DataLayer
         '*** AQUI COMIENZA EL DETALLE
         Public Function GetDetalle(ByVal Id As Int32) As List(Of CLS_OrdenCompraDET_Info)
 
-            ' Returns the lines of order Id, or Nothing. It never throws.
+            ' Returns the lines of order Id, or Nothing when it has none. Failures are rethrown.
             Dim sql As String = String.Empty
             Dim dt As DataTable
 
             Try
                 ' If DetailTableName was never resolved, the query text stays empty. Any failure
-                ' ExecuteDatatable raises with it is swallowed by the catch below, and the method
-                ' returns Nothing.
+                ' ExecuteDatatable raises with it is rethrown by the catch below.
                 If Not String.IsNullOrEmpty(DetailTableName) Then
                     ' This query does not filter NUM_DOC > 0, and Delete leaves detail rows under
                     ' the positive number. So GetDetalle(57) still returns the lines of a deleted
@@ -533,12 +532,13 @@ Namespace DataLayer
                 End If
 
             Catch ex As Exception
-
+                Dim msg As String = String.Format("CLS_COM_OrdenesCompra_DAL.GetDetalle: {0}", ex.Message)
+                Console.WriteLine(msg)
+                Throw New Exception(msg)
             End Try
 
-            ' Nothing comes back for no lines, for a failed query and for an empty table name
-            ' alike. Callers cannot tell these apart, and nothing is logged or rethrown. Callers
-            ' must expect Nothing, not an empty list.
+            ' Nothing comes back when the order has no lines. Callers must expect Nothing, not an
+            ' empty list.
             Return Nothing
 
         End Function
