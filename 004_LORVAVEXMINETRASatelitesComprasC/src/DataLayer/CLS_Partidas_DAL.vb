@@ -292,9 +292,9 @@ Public Class CLS_Partidas_DAL
                 End With
 
                 Registros = New List(Of List(Of CLS_FieldValues))
-                ' Detalles must not be Nothing here either. An object loaded by GetEntityObject
-                ' with no detail lines carries Nothing and will fail at this loop.
-                For Each Dato As CLS_PartidaDET_Info In COM_PartidasInfo.Detalles
+                ' An object loaded by GetEntityObject with no detail lines carries Nothing, which is
+                ' sent here as an empty set of detail records.
+                For Each Dato As CLS_PartidaDET_Info In If(COM_PartidasInfo.Detalles, New List(Of CLS_PartidaDET_Info))
                     DET_Valores = New List(Of CLS_FieldValues)
                     With Dato
                         DET_Valores.Add(New CLS_FieldValues("Cantidad", .Cantidad, ModEnums.FieldType.CLS_Integer))
@@ -345,6 +345,8 @@ Public Class CLS_Partidas_DAL
                 ' The detail query has no NUM_DOC > 0 filter. Lines of a soft-deleted header still
                 ' answer to the positive number.
                 sqlstr = String.Format("SELECT * FROM {0} WHERE NUM_DOC={1}", DetailTableName, Id)
+            Else
+                Throw New Exception("No se encontró la tabla de detalle.")
             End If
             dt = SqlHelper.ExecuteDatatable(sqlstr, ConnectionString)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -354,10 +356,13 @@ Public Class CLS_Partidas_DAL
                 Next
                 Return lista
             End If
-        Catch ex As Exception : End Try
-        ' Callers get Nothing, not an empty list, both when no lines exist and when the query or
-        ' mapping throws, because the catch above discards the error. An empty DetailTableName
-        ' leaves sqlstr empty, and that call ends up here too.
+        Catch ex As Exception
+            Dim Message As String = String.Format("CLS_COM_Partidas_DAL.GetDetalle: {0}", ex.Message)
+            Console.WriteLine(Message)
+            Throw New Exception(Message)
+        End Try
+        ' Callers get Nothing, not an empty list, when no lines exist. A failing query or
+        ' mapping, or an empty DetailTableName, is rethrown by the catch above.
         Return Nothing
     End Function
 
