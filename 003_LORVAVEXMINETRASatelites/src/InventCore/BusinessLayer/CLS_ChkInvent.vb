@@ -1153,7 +1153,7 @@ Public Class CLS_ChkInvent
 				' Each SUBSET option reads .Id from a lookup by code. A code that was never
 				' created makes this line throw, which stops the check.
 				bal_Menu.CreateMenuOption(m11_11_1, "Datos generales", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-COM_Config_General").Id, Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Configuración General
-				bal_Menu.CreateMenuOption(m11_11_1, "Catálogo de Proveedores", "", "INTEGRADOR", integrador.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyNameComp, "") ''Opcion de Catálogo de Proveedores
+				bal_Menu.CreateMenuOption(m11_11_1, "Catálogo de Proveedores", "", "INTEGRADOR", integrador.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCodeComp, "") ''Opcion de Catálogo de Proveedores
 				bal_Menu.CreateMenuOption(m11_11_1, "Catálogo de artículos", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-ARTICULOS").Id, Nothing, "", m_AssemblyCodeComp, "") '''Catalogo de articulos
 
 				Dim m11_12_1 As Integer = bal_Menu.CreateMenuItem(m11_1, "Configuración Avanzada", "", m_AssemblyCodeComp) 'Creando Menu Configuración Avanzada
@@ -1222,10 +1222,10 @@ Public Class CLS_ChkInvent
 
 				Dim m3 As Integer = bal_Menu.CreateMenuItem(m1_1, "Reportes", "", m_AssemblyCodeComp) 'Creando Menu Reportes
 				Dim m3_1 As Integer = bal_Menu.CreateMenuItem(m3, "Básicos", "", m_AssemblyCodeComp) 'Creando Menu reportes básicos
-				bal_Menu.CreateMenuOption(m3_1, "Req. X Prioridad", "", "REPORTE", poBal_Reporte.GetId("COM_ReqEspeciales"), Nothing, "", "INVENT", "") ''Opcion de Requisiciones Especiales
-				bal_Menu.CreateMenuOption(m3_1, "Formato de Req. Compra", "", "REPORTE", poBal_Reporte.GetId("COM_FormatoRC"), Nothing, "", "INVENT", "") ''Opcion de Formato Req. de compra
-				bal_Menu.CreateMenuOption(m3_1, "Formato de Orden de Compra", "", "REPORTE", poBal_Reporte.GetId("COM_FormatoOC"), Nothing, "", "INVENT", "") ''Opcion de Formato Orden de compra libre
-				bal_Menu.CreateMenuOption(m3_1, "Ordenes de Compra X Fechas", "", "REPORTE", poBal_Reporte.GetId("COM_OCXFECHA"), Nothing, "", "INVENT", "") ''Opcion de ordenes de compra por fechas
+				bal_Menu.CreateMenuOption(m3_1, "Req. X Prioridad", "", "REPORTE", poBal_Reporte.GetId("COM_ReqEspeciales"), Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Requisiciones Especiales
+				bal_Menu.CreateMenuOption(m3_1, "Formato de Req. Compra", "", "REPORTE", poBal_Reporte.GetId("COM_FormatoRC"), Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Formato Req. de compra
+				bal_Menu.CreateMenuOption(m3_1, "Formato de Orden de Compra", "", "REPORTE", poBal_Reporte.GetId("COM_FormatoOC"), Nothing, "", m_AssemblyCodeComp, "") ''Opcion de Formato Orden de compra libre
+				bal_Menu.CreateMenuOption(m3_1, "Ordenes de Compra X Fechas", "", "REPORTE", poBal_Reporte.GetId("COM_OCXFECHA"), Nothing, "", m_AssemblyCodeComp, "") ''Opcion de ordenes de compra por fechas
 
 				Dim m4 As Integer = bal_Menu.CreateMenuItem(m1_1, "Procesos", "", m_AssemblyCodeComp) 'Creando Menu Procesos
 				' These process options differ from the inventory ones only in the last argument
@@ -1271,11 +1271,11 @@ Public Class CLS_ChkInvent
 
 				Dim m11_1 As Integer = bal_Menu.CreateMenuItem(m1_1, "Configuración", "", m_AssemblyCode) 'Creando Menu Configuración
 				Dim m11_11 As Integer = bal_Menu.CreateMenuItem(m11_1, "Inicializa Sistema", "", m_AssemblyCode) 'Creando Menu Inicializa Sistema
-				bal_Menu.CreateMenuOption(m11_11, "Asistente de configuracion Inicial", "", "EXE", String.Format("{0}", mDefaultExe), "&USR &PASS ASISTENTE", Nothing, "", m_AssemblyName, "")
+				bal_Menu.CreateMenuOption(m11_11, "Asistente de configuracion Inicial", "", "EXE", String.Format("{0}", mDefaultExe), "&USR &PASS ASISTENTE", Nothing, "", m_AssemblyCode, "")
 
 				Dim m11_12 As Integer = bal_Menu.CreateMenuItem(m11_1, "Configuración Básica", "", m_AssemblyCode) 'Creando Menu Configuración Básica
 				bal_Menu.CreateMenuOption(m11_12, "Departamentos", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_Departamentos").Id, Nothing, "", m_AssemblyCode, "") ''Opcion de Departamentos
-				bal_Menu.CreateMenuOption(m11_12, "Catálogo de Proveedores", "", "INTEGRADOR", integrador.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyName, "") ''Opcion de Catálogo de Proveedores
+				bal_Menu.CreateMenuOption(m11_12, "Catálogo de Proveedores", "", "INTEGRADOR", integrador.Id, CLS_Image.ConvertImageToByteArray(My.Resources.Group, System.Drawing.Imaging.ImageFormat.Png), "", m_AssemblyCode, "") ''Opcion de Catálogo de Proveedores
 				bal_Menu.CreateMenuOption(m11_12, "Grupo de artículos", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_Grupos").Id, Nothing, "", m_AssemblyCode, "") ''Opcion de Grupos de Artículos
 				bal_Menu.CreateMenuOption(m11_12, "Marcas de artículos", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_Marcas").Id, Nothing, "", m_AssemblyCode, "") ''Opcion de Marcas de Artículos
 				bal_Menu.CreateMenuOption(m11_12, "Unidad y empaque", "", "SUBSET", poBal_SubSet.GetSubSetConfiguration("SubSet-INV_UnidadEmpaque").Id, Nothing, "", m_AssemblyCode, "") ''Opcion de Unidad y Empaque
