@@ -1593,6 +1593,8 @@ Namespace InventCore.BusinessLayer
                         Almacen.Hide = True
                         Prov.Hide = True
                         NombreProveedor.Hide = True
+                        Prov.isMandatory = False
+                        NombreProveedor.isMandatory = False
                         TipoIva.Hide = True
                         TipoDesc.Hide = True
                         Descuento.Hide = True
