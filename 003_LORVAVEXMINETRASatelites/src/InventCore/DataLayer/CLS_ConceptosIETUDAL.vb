@@ -178,11 +178,11 @@ Public Class CLS_ConceptosIETUDAL
             If Not Ds Is Nothing AndAlso Ds.Rows.Count > 0 Then
                 ''---------------------------------------------------------------------------
                 ''Actualiza el registro ya existente
-                Update(EntityObject, ConnString)
+                ReturnValue = Update(EntityObject, ConnString)
             Else
                 ''---------------------------------------------------------------------------
                 ''Ingresa el nuevo registro
-                Insert(EntityObject, ConnString)
+                ReturnValue = Insert(EntityObject, ConnString)
             End If
 
         Catch ex As Exception

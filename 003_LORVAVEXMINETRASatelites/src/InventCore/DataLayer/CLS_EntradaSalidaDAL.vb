@@ -107,11 +107,10 @@ Namespace InventCore.DataLayer
                                                                  New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
                     EntityObject.Id = CInt(DT.Rows(0)("num_doc"))
-                    Update(EntityObject, ConnString)
+                    Return Update(EntityObject, ConnString)
                 Else
-                    Insert(EntityObject, ConnString)
+                    Return Insert(EntityObject, ConnString)
                 End If
-                Return 0
             Catch ex As Exception
                 Dim msg As String = String.Format("CLS_EntradaSalidaDAL.Replicate: {0}", ex.Message)
                 Console.WriteLine(msg)

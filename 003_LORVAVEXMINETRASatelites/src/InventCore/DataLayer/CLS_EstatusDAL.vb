@@ -132,11 +132,10 @@ Namespace InventCore.DataLayer
                 Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = @num_doc", TableName), ConnString,
                                                                  New Dictionary(Of String, Object) From {{"@num_doc", EntityObject.Id}})
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
-                    Update(EntityObject, ConnString)
+                    Return Update(EntityObject, ConnString)
                 Else
-                    Insert(EntityObject, ConnString)
+                    Return Insert(EntityObject, ConnString)
                 End If
-                Return 0
             Catch ex As Exception
                 Dim msg As String = String.Format("CLS_EstatusDAL.Replicate: {0}", ex.Message)
                 Console.WriteLine(msg)

@@ -174,9 +174,9 @@ Namespace InventCore.DataLayer
                 dt = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HTN, EntityObject.Id), ConnString)
 
                 If ((dt IsNot Nothing) AndAlso (dt.Rows.Count > 0)) Then
-                    Call Update(EntityObject, ConnString)
+                    result = Update(EntityObject, ConnString)
                 Else
-                    Call Insert(EntityObject, ConnString)
+                    result = Insert(EntityObject, ConnString)
                 End If
 
                 Return result

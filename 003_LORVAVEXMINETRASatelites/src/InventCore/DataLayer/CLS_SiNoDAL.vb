@@ -222,12 +222,12 @@ Namespace InventCore.DataLayer
                 ' found.
                 If Not objDataTable Is Nothing AndAlso objDataTable.Rows.Count > 0 Then
                     'El Registro ya existe, asi que procedemos a actualizarlo.
-                    Me.Update(EntityObject, ConnString)
+                    intReturn = Me.Update(EntityObject, ConnString)
                 Else
                     'No exuste, y tenemos que crearlo
-                    Me.Insert(EntityObject, ConnString)
+                    intReturn = Me.Insert(EntityObject, ConnString)
                 End If
-                ' Always 0, whichever branch ran. The value from Update or Insert is not passed
+                ' The value from Update or Insert, whichever branch ran, is passed
                 ' back.
                 Return intReturn
             Catch ex As Exception

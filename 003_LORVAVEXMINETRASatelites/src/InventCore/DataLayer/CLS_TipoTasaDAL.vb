@@ -186,9 +186,9 @@ Public Class CLS_TipoTasaDAL
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HTName, EntityObject.Id), ConnString)
 
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
-                Me.Update(EntityObject, ConnString)
+                result = Me.Update(EntityObject, ConnString)
             Else
-                Me.Insert(EntityObject, ConnString)
+                result = Me.Insert(EntityObject, ConnString)
             End If
 
             Return result
