@@ -6,6 +6,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects.DefaultBooks
 Imports LORVAVEX.MINETRA.Satelites.InventCore.BusinessLayer
 Imports LORVAVEX.MINETRA.Satelites.InventCore.DataLayer
 Imports LORVAVEX.MINETRA.Satelites.InventCore.EntityObjects
+Imports Inv = LORVAVEX.MINETRA.Satelites.InventCore
 
 ''' <summary>
 ''' Jobs 13-16: REPLICATE, TRASPASO, INVFISICO, POLIZAAJUSTE. The warehouse project (Id 2 of the
@@ -109,6 +110,14 @@ Public Class DocumentJobsTests
     End Sub
 
     <Fact>
+    Public Sub ReplicateOfASupplierKeepsItsInteriorNumber()
+        Dim supplier = New CLS_SupplierBAL().Save(New Inv.EntityObjects.CLS_SupplierInfo With {.RFC = "T2RFC", .Clave = "T2RFC", .RazonSocial = "Proveedor T2", .NoInterior = "4-B", .DiasCredito = "0"})
+        Assert.Equal("4-B", New CLS_SupplierBAL().GetSupplier(supplier).NoInterior)
+        Assert.Empty(ModuleDatabase.RunOption("REPLICATE", BookId("eSupplier"), supplier.ToString))
+        Assert.Equal("4-B", Alm("SELECT NoInterior FROM " & GetHeaderTableName("eSupplier", AlmConnection) & " WHERE RFC = 'T2RFC'"))
+    End Sub
+
+    <Fact>
     Public Sub ReplicateOfAGroupCopiesItsTypeAndDepartmentLines()
         Dim group As New CLS_GrupoArticuloInfo With {.Tipo = 2, .Clave = "T2G", .Descripcion = "Grupo T2"}
         group.Detalle.Add(New CLS_GrupoArticuloDETInfo With {.CveDepto = "98", .Departamento = "Uno", .CuentaContable = "5101"})
@@ -175,6 +184,7 @@ Public Class DocumentJobsTests
         Assert.Equal("T2TA=4,T2TB=1", Alm(Lineas, 11, id))
         Assert.Equal("T2TA=4,T2TB=1", Alm(Existencias, "T2T%"))
         Assert.Equal(1, CInt(ModuleDatabase.Scalar("SELECT Estatus FROM INV_TraspasoAlmacenENC WHERE num_doc = @p0", id)))
+        Assert.Equal("", ModuleDatabase.Scalar("SELECT CONCAT(IFNULL(Observaciones1, ''), IFNULL(Observaciones2, '')) FROM INV_TraspasoAlmacenENC WHERE num_doc = @p0", id))
     End Sub
 
     <Fact>

@@ -122,6 +122,13 @@ Public Class ReportJobsTests
                                                     "WHERE m.option_type = 'REPORTE' AND r.id IS NULL")))
     End Sub
 
+    ''' <summary>A date range report proposes the period's last day as its final date, not its first.</summary>
+    <Fact>
+    Public Sub NoReportProposesThePeriodStartAsItsFinalDate()
+        Assert.Equal(0L, CLng(ModuleDatabase.Scalar("SELECT COUNT(*) FROM dbreport_questions WHERE filter_name = '@FHAFIN' AND environment_variable = @p0",
+                                                    CInt(LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_ReportQuestionInfo.eEnvironmentVariable.PeriodoFechaInicial))))
+    End Sub
+
     Private Shared Function Cell(ByVal v As Object) As String
         If TypeOf v Is Date Then Return CDate(v).ToString("yyyy-MM-dd")
         If TypeOf v Is Decimal OrElse TypeOf v Is Double OrElse TypeOf v Is Long OrElse TypeOf v Is Integer Then Return CDec(v).ToString("0.####", CultureInfo.InvariantCulture)
