@@ -138,20 +138,20 @@ Namespace Classes
                 Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_DepartamentoBAL
                 Call objDepto.ReplicateToInvet(Num_Doc)
             ElseIf bookname = "eSupplier".ToUpper Then
-                Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_SupplierBAL
-                Call objDepto.ReplicateToInvet(Num_Doc)
+                Dim objSupplier As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_SupplierBAL
+                Call objSupplier.ReplicateToInvet(Num_Doc)
             ElseIf bookname = "INV_Grupos".ToUpper Then
-                Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_GrupoArticuloBAL
-                Call objDepto.ReplicateToInvet(Num_Doc)
+                Dim objGrupo As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_GrupoArticuloBAL
+                Call objGrupo.ReplicateToInvet(Num_Doc)
             ElseIf bookname = "INV_Marcas".ToUpper Then
-                Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_MarcaArticuloBAL
-                Call objDepto.ReplicateToInvet(Num_Doc)
+                Dim objMarca As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_MarcaArticuloBAL
+                Call objMarca.ReplicateToInvet(Num_Doc)
             ElseIf bookname = "INV_UnidadEmpaque".ToUpper Then
-                Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_UnidadEmpaqueBAL
-                Call objDepto.ReplicateToInvet(Num_Doc)
+                Dim objUnidad As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_UnidadEmpaqueBAL
+                Call objUnidad.ReplicateToInvet(Num_Doc)
             ElseIf bookname = "eProduct".ToUpper Then
-                Dim objDepto As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_eProductBAL
-                Call objDepto.ReplicateToInvet(Num_Doc)
+                Dim objProduct As New MINETRA.Satelites.InventCore.BusinessLayer.CLS_eProductBAL
+                Call objProduct.ReplicateToInvet(Num_Doc)
             End If
             Return True
         End Function

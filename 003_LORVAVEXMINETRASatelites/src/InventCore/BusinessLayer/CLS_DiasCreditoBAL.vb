@@ -300,7 +300,7 @@ Namespace InventCore.BusinessLayer
                 Dim tipoAlmacen As Double = CDbl(oCnfGral.GetEntityObject("Num_Doc = 1").TipoAlmacen)
 
                 If tipoAlmacen = 1 Then
-                    Dim oDepartamentoDAL As CLS_DiasCreditoDAL = New CLS_DiasCreditoDAL()
+                    Dim oDiasCreditoDAL As CLS_DiasCreditoDAL = New CLS_DiasCreditoDAL()
                     Dim oAlmacenDAL As CLS_AlmacenDAL = New CLS_AlmacenDAL()
                     Dim objProjectBAL As CLS_Project = New CLS_Project()
                     Dim projects As List(Of CLS_ProjectInfo) = objProjectBAL.DeserializeProjects()
@@ -320,10 +320,10 @@ Namespace InventCore.BusinessLayer
                                 Dim oCnn99 As LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99 = objProjectBAL.GetConnectionStringsObject(item)
                                 ' The record is reread for each matching project. If it is
                                 ' missing, that project is skipped without error.
-                                Dim objEntity As CLS_DiasCreditoInfo = oDepartamentoDAL.GetEntityObject(Num_Doc)
+                                Dim objEntity As CLS_DiasCreditoInfo = oDiasCreditoDAL.GetEntityObject(Num_Doc)
 
                                 If objEntity IsNot Nothing Then
-                                    oDepartamentoDAL.Replicate(objEntity, oCnn99.SystemConnectionString)
+                                    oDiasCreditoDAL.Replicate(objEntity, oCnn99.SystemConnectionString)
                                 End If
                             End If
                         Next

@@ -296,7 +296,7 @@ Public Class CLS_EstatusBAL
             Dim TipoAlm As Double = CDbl(oConfigBAL.GetEntityObject("Num_Doc = 1").TipoAlmacen)
             If TipoAlm = 1 Then
 
-                Dim oDepaDAL As New CLS_EstatusDAL
+                Dim oEstatusDAL As New CLS_EstatusDAL
                 Dim oAlmDAL As New CLS_AlmacenDAL
                 Dim oProjBAL As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
                 Dim oProjectLS As List(Of CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo) = oProjBAL.DeserializeProjects
@@ -312,10 +312,10 @@ Public Class CLS_EstatusBAL
                         If proyObj.Id = IdProyecto Then
                             oConnSE = oProjBAL.GetConnectionStringsObject(proyObj)
 
-                            Dim oDepa As CLS_EstatusInfo = oDepaDAL.GetEntityObject(Num_Doc)
+                            Dim oEstatus As CLS_EstatusInfo = oEstatusDAL.GetEntityObject(Num_Doc)
                             ' A missing status is skipped without error.
-                            If Not oDepa Is Nothing Then
-                                oDepaDAL.Replicate(oDepa, oConnSE.SystemConnectionString)
+                            If Not oEstatus Is Nothing Then
+                                oEstatusDAL.Replicate(oEstatus, oConnSE.SystemConnectionString)
                             End If
 
                         End If

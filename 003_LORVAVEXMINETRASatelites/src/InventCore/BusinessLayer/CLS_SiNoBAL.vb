@@ -284,8 +284,8 @@ Public Class CLS_SiNoBAL
 
         Try
 
-            Dim emp As CLS_SiNoInfo
-            Dim deptoDal As New CLS_SiNoDAL
+            Dim siNo As CLS_SiNoInfo
+            Dim siNoDal As New CLS_SiNoDAL
 
             Dim Almacen As New CLS_AlmacenDAL
 
@@ -307,11 +307,11 @@ Public Class CLS_SiNoBAL
                     If proy.Id = ProyectoID Then
                         'recuperando la configuración
                         Dim admSys As CLS_Config99 = objProject.GetConnectionStringsObject(proy)
-                        emp = deptoDal.GetEntityObject(Num_Doc)
+                        siNo = siNoDal.GetEntityObject(Num_Doc)
                         ' If the record does not exist, nothing is replicated for that project.
                         ' Warehouses whose project is not in the list are skipped.
-                        If emp IsNot Nothing Then
-                            deptoDal.Replicate(emp, admSys.SystemConnectionString)
+                        If siNo IsNot Nothing Then
+                            siNoDal.Replicate(siNo, admSys.SystemConnectionString)
                         End If
                     End If
                 Next
