@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 and 2: CHK and CHKCOM build the module's books, procedures and registrations.</summary>
+''' <summary>CHK and CHKCOM build the module's books, procedures and registrations.</summary>
 <Collection("Module")>
 Public Class ChkTests
     Private ReadOnly Db As ModuleDatabase

@@ -7,7 +7,7 @@ Imports Inv = LORVAVEX.MINETRA.Satelites.InventCore
 Imports Linea = LORVAVEX.MINETRA.Satelites.ComprasCore.EntityObjects.CLS_DocumentoGeneralDETInfo
 
 ''' <summary>
-''' Jobs 7-10, 18 and 19: the purchases day (CIERRECOM, ABRECOM), the stock-replenishment requisition (RCFROMINV),
+''' The purchases day (CIERRECOM, ABRECOM), the stock-replenishment requisition (RCFROMINV),
 ''' the status change of inventory documents (ESTATUS), filling a warehouse requisition (SURTEREQ) and authorizing a
 ''' purchase requisition (AUTORIZAOC), with the rules they rest on.
 ''' </summary>
@@ -73,7 +73,7 @@ Public Class ComprasJobsTests
                            Function(r) String.Join(",", r.ItemArray.Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0.##"), v.ToString)))))
     End Function
 
-    ' ---- Job 7: CIERRECOM ----
+    ' ---- CIERRECOM ----
     <Fact>
     Public Sub CierreComClosesTheDayShownAndWarnsOfArticlesAtMinimum()
         Articulo("T3CIE1", "T3CIE", 2, 5, 20)
@@ -91,7 +91,7 @@ Public Class ComprasJobsTests
         Assert.Contains("T3CIE1", CStr(ModuleDatabase.Scalar("SELECT Mensaje FROM eAvisoENC WHERE Mensaje LIKE '%T3CIE%'")))
     End Sub
 
-    ' ---- Job 8: ABRECOM ----
+    ' ---- ABRECOM ----
     <Fact>
     Public Sub AbreComOpensThePurchasesDayOnThePickedDate()
         Dim elegida = FechaCompras().Date.AddDays(-1)
@@ -105,7 +105,7 @@ Public Class ComprasJobsTests
                      ModuleDatabase.Scalar("SELECT Mensaje FROM eAvisoENC WHERE Asunto = 'FECHA DE COMPRAS' ORDER BY num_doc DESC LIMIT 1"))
     End Sub
 
-    ' ---- Job 9: RCFROMINV ----
+    ' ---- RCFROMINV ----
     Private Shared Function RunRcFromInv(ByVal preview As DataTable) As List(Of String)
         Return Run("RCFROMINV", Sub(f)
                                     ScreenUser.Field(Of TextBox)(f, "txtGrupo").Text = "T3RC"
@@ -183,7 +183,7 @@ Public Class ComprasJobsTests
         Assert.Equal(0, CInt(ModuleDatabase.Scalar("SELECT COUNT(*) FROM COM_DocumentoGeneralDET WHERE Codigo LIKE 'T3RB%'")))
     End Sub
 
-    ' ---- Job 10: ESTATUS ----
+    ' ---- ESTATUS ----
     ''' <summary>An entry for an order (OC) and an exit of the inventory system date; returns the entry's and the order's num_doc.</summary>
     Private Shared Function EntradaDeOrden(ByVal Clave As String, ByVal EstatusEntrada As String) As Integer()
         Articulo(Clave & "A", Clave, 0, 0, 0)
@@ -238,7 +238,7 @@ Public Class ComprasJobsTests
         Assert.Equal("T3EOA,6;T3EOB,6", Filas("SELECT Clave, Exis_TeorU FROM eProductENC WHERE Clave LIKE 'T3EO%' ORDER BY Clave"))
     End Sub
 
-    ' ---- Job 18: SURTEREQ ----
+    ' ---- SURTEREQ ----
     <Fact>
     Public Sub SurteReqMakesTheExitAndThePurchaseDocuments()
         Articulo("T3SRA", "T3SR", 40, 5, 50, 1200)
@@ -278,7 +278,7 @@ Public Class ComprasJobsTests
         Assert.Equal("PS,0", Filas("SELECT Estatus, DoctoSD FROM COM_DocumentoGeneralENC WHERE num_doc = @p0", movida))
     End Sub
 
-    ' ---- Job 19: AUTORIZAOC ----
+    ' ---- AUTORIZAOC ----
     <Fact>
     Public Sub AutorizaOcMakesOneOrderPerSupplier()
         Dim p1 = Proveedor("T3AOP1"), p2 = Proveedor("T3AOP2")

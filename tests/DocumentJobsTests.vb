@@ -9,7 +9,7 @@ Imports LORVAVEX.MINETRA.Satelites.InventCore.EntityObjects
 Imports Inv = LORVAVEX.MINETRA.Satelites.InventCore
 
 ''' <summary>
-''' Jobs 13-16: REPLICATE, TRASPASO, INVFISICO, POLIZAAJUSTE. The warehouse project (Id 2 of the
+''' REPLICATE, TRASPASO, INVFISICO, POLIZAAJUSTE. The warehouse project (Id 2 of the
 ''' project list INVENT_PROJECTS names) is a second database, &lt;test database&gt;_alm2, built by CHK;
 ''' a warehouse of this database points to it.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports LORVAVEX.MINETRA.Satelites.InventCore.EntityObjects
 Imports Product = LORVAVEX.MINETRA.CoreFoundation.eBOOK.EntityObjects.DefaultBooks.CLS_ProductInfo
 
 ''' <summary>
-''' Jobs 0, 3, 4, 5, 6, 11 and 12: the main ribbon window and the option forms, driven through their
+''' The main ribbon window and the option forms, driven through their
 ''' own controls as a user does, then the database read back.
 ''' </summary>
 <Collection("Module")>

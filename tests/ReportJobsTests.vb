@@ -10,7 +10,7 @@ Imports LORVAVEX.MINETRA.WinForms.eBook
 Imports Com = LORVAVEX.MINETRA.Satelites.ComprasCore
 Imports Inv = LORVAVEX.MINETRA.Satelites.InventCore
 
-''' <summary>Jobs 20 (the registered reports, as the host's REPORTE menu runs them) and 17 (SENDMAIL).</summary>
+''' <summary>The registered reports, as the host's REPORTE menu runs them, and SENDMAIL.</summary>
 <Collection("Module")>
 Public Class ReportJobsTests
     Private ReadOnly Db As ModuleDatabase
@@ -135,7 +135,7 @@ Public Class ReportJobsTests
         Return If(IsDBNull(v), "", CStr(v))
     End Function
 
-    ''' <summary>Job 17: one mail through the SMTP server of the client configuration, with BODY (not the sender) as its body.</summary>
+    ''' <summary>SENDMAIL: one mail through the SMTP server of the client configuration, with BODY (not the sender) as its body.</summary>
     <Fact>
     Public Sub SendMailSendsOneMailThroughTheConfiguredServer()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
