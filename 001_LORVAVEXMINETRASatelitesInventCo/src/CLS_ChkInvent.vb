@@ -38,7 +38,7 @@ Public Class CLS_ChkInvent
     Private Const m_AssemblyNameComp As String = "ComprasNet"
 
     Private Const m_AssemblyDescription As String = "Módulo Inventarios."
-    Private Const m_AssamblyDescriptionCopm As String = "Modulo Compras."
+    Private Const m_AssemblyDescriptionComp As String = "Modulo Compras."
 
     Private Const m_AssemblyCode As String = "INVENT"
     ''' <summary>
@@ -1133,7 +1133,7 @@ Public Class CLS_ChkInvent
             ' Nothing and an empty list both mean no root exists yet.
             If resultado Is Nothing OrElse resultado.Count = 0 Then
                 'Se crea el menu de compras
-                Dim idMenuComp As Integer = oMenuBal.CreateMenuItem(0, m_AssemblyNameComp, m_AssamblyDescriptionCopm, m_AssemblyCodeComp)
+                Dim idMenuComp As Integer = oMenuBal.CreateMenuItem(0, m_AssemblyNameComp, m_AssemblyDescriptionComp, m_AssemblyCodeComp)
                 Dim idMenuConfigComp As Integer = oMenuBal.CreateMenuItem(idMenuComp, "Configuración", "", m_AssemblyCodeComp)
                 Dim idMenuConfigBasicaComp As Integer = oMenuBal.CreateMenuItem(idMenuConfigComp, "Configuración Básica", "", m_AssemblyCodeComp)
                 ' Each SUBSET option resolves its subset by code at this point. When a code has no

@@ -39,7 +39,7 @@ Public Class CLS_ChkInvent
 	''' </summary>
 	Const m_AssemblyNameComp As String = "ComprasNet"
 	Const m_AssemblyDescription As String = "Módulo Inventarios."
-	Const m_AssamblyDescriptionCopm As String = "Modulo Compras."
+	Const m_AssemblyDescriptionComp As String = "Modulo Compras."
 	Const m_AssemblyCode As String = "INVENT"
 	Const m_AssemblyCodeComp As String = "COMPRAS"
 	Const mDefaultExe As String = "Invent.exe"
@@ -1146,7 +1146,7 @@ Public Class CLS_ChkInvent
 			mInfo.ParentId = 0
 			Dim mLista As List(Of CoreFoundation.Estuder.EntityObjects.CLS_MenuInfo) = bal_Menu.FindBy(mInfo)
 			If mLista Is Nothing OrElse mLista.Count = 0 Then
-				Dim m1_1 As Integer = bal_Menu.CreateMenuItem(0, m_AssemblyNameComp, m_AssamblyDescriptionCopm, m_AssemblyCodeComp) 'Creando Menu COMPRAS
+				Dim m1_1 As Integer = bal_Menu.CreateMenuItem(0, m_AssemblyNameComp, m_AssemblyDescriptionComp, m_AssemblyCodeComp) 'Creando Menu COMPRAS
 
 				Dim m11_1 As Integer = bal_Menu.CreateMenuItem(m1_1, "Configuración", "", m_AssemblyCodeComp) 'Creando Menu Configuración
 				Dim m11_11_1 As Integer = bal_Menu.CreateMenuItem(m11_1, "Configuración Básica", "", m_AssemblyCodeComp) 'Creando Menu Configuración Básica

@@ -72,7 +72,7 @@ Public Class CLS_GrupoArticuloDAL
             ' condition means an Id of 0 or less matches no detail rows.
             dt = SqlHelper.ExecuteDatatable(String.Format("select * from {0} where (num_doc>0) and (num_doc={1})", DetailTable, GrupoArticuloInfo.Id), _
                                         CONFIG.SystemConnectionString)
-            Dim lstDepartento As New List(Of CLS_GrupoArticuloDETInfo)
+            Dim lstDepartamento As New List(Of CLS_GrupoArticuloDETInfo)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 ' The query has no ORDER BY, so detail lines are added in whatever order the
                 ' database returns them.

@@ -40,7 +40,7 @@ Namespace InventCore.DataLayer
                     ' never see DBNull in the header fields.
                     FInfo.Almacen = IIf(IsDBNull(dtTraspaso.Rows(0)("Almacen")), "", dtTraspaso.Rows(0)("Almacen"))
                     FInfo.Estatus = IIf(IsDBNull(dtTraspaso.Rows(0)("Estatus")), 0, dtTraspaso.Rows(0)("Estatus"))
-                    FInfo.DocEntada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
+                    FInfo.DocEntrada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
                     FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), "", dtTraspaso.Rows(0)("Observaciones1"))
                     FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), "", dtTraspaso.Rows(0)("Observaciones2"))
                 End If
@@ -84,7 +84,7 @@ Namespace InventCore.DataLayer
                     With EntityObject
                         FieldValues.Add(New CLS_FieldValues("Almacen", .Almacen, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Estatus", .Estatus, ModEnums.FieldType.N_Deci))
-                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntada, ModEnums.FieldType.N_Deci))
+                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntrada, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Observaciones1", .Observaciones1, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Observaciones2", .Observaciones2, ModEnums.FieldType.Text))
                     End With
@@ -113,7 +113,7 @@ Namespace InventCore.DataLayer
                     With EntityObject
                         FieldValues.Add(New CLS_FieldValues("Almacen", .Almacen, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Estatus", .Estatus, ModEnums.FieldType.N_Deci))
-                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntada, ModEnums.FieldType.N_Deci))
+                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntrada, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Observaciones1", .Observaciones1, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Observaciones2", .Observaciones2, ModEnums.FieldType.Text))
                     End With
@@ -142,7 +142,7 @@ Namespace InventCore.DataLayer
                         FieldValues.Add(New CLS_FieldValues("num_doc", .Id, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Almacen", .Almacen, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Estatus", .Estatus, ModEnums.FieldType.N_Deci))
-                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntada, ModEnums.FieldType.N_Deci))
+                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntrada, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Observaciones1", .Observaciones1, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Observaciones2", .Observaciones2, ModEnums.FieldType.Text))
                         'No se actualizan valores en el detalle porque se edita fuera de Minetra
@@ -170,7 +170,7 @@ Namespace InventCore.DataLayer
                         FieldValues.Add(New CLS_FieldValues("num_doc", .Id, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Almacen", .Almacen, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Estatus", .Estatus, ModEnums.FieldType.N_Deci))
-                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntada, ModEnums.FieldType.N_Deci))
+                        FieldValues.Add(New CLS_FieldValues("DocEntrada", .DocEntrada, ModEnums.FieldType.N_Deci))
                         FieldValues.Add(New CLS_FieldValues("Observaciones1", .Observaciones1, ModEnums.FieldType.Text))
                         FieldValues.Add(New CLS_FieldValues("Observaciones2", .Observaciones2, ModEnums.FieldType.Text))
                         'No se actualizan valores en el detalle porque se edita fuera de Minetra
@@ -201,7 +201,7 @@ Namespace InventCore.DataLayer
                     FInfo.Id = IIf(IsDBNull(dtTraspaso.Rows(0)("num_doc")), 0, dtTraspaso.Rows(0)("num_doc"))
                     FInfo.Almacen = IIf(IsDBNull(dtTraspaso.Rows(0)("Almacen")), "", dtTraspaso.Rows(0)("Almacen"))
                     FInfo.Estatus = IIf(IsDBNull(dtTraspaso.Rows(0)("Estatus")), 0, dtTraspaso.Rows(0)("Estatus"))
-                    FInfo.DocEntada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
+                    FInfo.DocEntrada = IIf(IsDBNull(dtTraspaso.Rows(0)("DocEntrada")), 0, dtTraspaso.Rows(0)("DocEntrada"))
                     FInfo.Observaciones1 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones1")), "", dtTraspaso.Rows(0)("Observaciones1"))
                     FInfo.Observaciones2 = IIf(IsDBNull(dtTraspaso.Rows(0)("Observaciones2")), "", dtTraspaso.Rows(0)("Observaciones2"))
                 End If

@@ -10,7 +10,7 @@ Namespace InventCore.EntityObjects
         Private m_Id As Integer
         Private m_Almacen As String
         Private m_Estatus As Integer
-        Private m_DocEntada As Double
+        Private m_DocEntrada As Double
         Private m_Observaciones1 As String
         Private m_Observaciones2 As String
         Private m_Detalle As List(Of CLS_TraspasoAlmacenDETInfo)
@@ -50,12 +50,12 @@ Namespace InventCore.EntityObjects
             End Set
         End Property
 
-        Public Property DocEntada() As Double
+        Public Property DocEntrada() As Double
             Get
-                Return m_DocEntada
+                Return m_DocEntrada
             End Get
             Set(ByVal Value As Double)
-                m_DocEntada = Value
+                m_DocEntrada = Value
             End Set
         End Property
 
