@@ -325,4 +325,12 @@ Public Class ComprasJobsTests
         Dim n = bal.Save(New Com.EntityObjects.CLS_DocumentoGeneralInfo With {.TipodeDocumento = 2, .Estatus = "N", .FueFaltante = "S", .FechaDocumento = Now, .FechaEntrega = Now})
         Assert.Equal("S", bal.GetEntityObject(n).FueFaltante)
     End Sub
+
+    <Fact>
+    Public Sub AnOrderRequestKeepsItsOwnPaymentAmountAndRate()
+        Dim dal As New Com.DataLayer.CLS_OrdenesPedidosDAL With {.ConnectionString = ModuleDatabase.Connection}
+        Dim numDoc = dal.Insert(New Com.EntityObjects.CLS_OrdenPedidoInfo With {
+            .NumeroOrdendeCompra = "T3OP", .Monto = "100", .TipodeCambio = "1", .MontodePago = "40", .TipodeCambioPago = "20"})
+        Assert.Equal("40|20", ModuleDatabase.Scalar("SELECT CONCAT(CAST(MontodePago AS SIGNED), '|', CAST(TipodeCambioPag AS SIGNED)) FROM Pedido_OrdenTerraENC WHERE num_doc = @p0", numDoc))
+    End Sub
 End Class
