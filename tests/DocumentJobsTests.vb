@@ -156,6 +156,28 @@ Public Class DocumentJobsTests
         Assert.Equal("Tal vez T2", Alm("SELECT Descripcion FROM INV_SiNoENC WHERE Clave = 'T'"))
     End Sub
 
+    <Fact>
+    Public Sub CatalogsReplicatedTwiceKeepOneCopy()
+        ' Each catalogue's record U is never replicated, so record V gets another number in the warehouse than here.
+        Call New CLS_SiNoBAL().Save(New CLS_SiNoInfo With {.Clave = "U", .Descripcion = "Sin copia T2"})
+        Dim sino = New CLS_SiNoBAL().Save(New CLS_SiNoInfo With {.Clave = "V", .Descripcion = "Copia T2"})
+        Call New CLS_EstatusBAL().Save(New CLS_EstatusInfo With {.Clave = "U", .Descripcion = "SIN COPIA T2"})
+        Dim estatus = New CLS_EstatusBAL().Save(New CLS_EstatusInfo With {.Clave = "V", .Descripcion = "COPIA T2"})
+        Call New CLS_TipoAlmacenBAL().Save(New CLS_TipoAlmacenInfo With {.Clave = "U", .Descripcion = "Sin copia T2"})
+        Dim tipoAlmacen = New CLS_TipoAlmacenBAL().Save(New CLS_TipoAlmacenInfo With {.Clave = "V", .Descripcion = "Copia T2"})
+        Call New CLS_TipoDescuentoBAL().Save(New CLS_TipoDescuentoInfo With {.Clave = "U", .Descripcion = "Sin copia T2"})
+        Dim tipoDescuento = New CLS_TipoDescuentoBAL().Save(New CLS_TipoDescuentoInfo With {.Clave = "V", .Descripcion = "Copia T2"})
+        For i = 1 To 2
+            Call New CLS_SiNoBAL().ReplicateToInvet(sino)
+            Call New CLS_EstatusBAL().ReplicateToInvet(estatus)
+            Call New CLS_TipoAlmacenBAL().ReplicateToInvet(tipoAlmacen)
+            Call New CLS_TipoDescuentoBAL().ReplicateToInvet(tipoDescuento)
+        Next
+        For Each book In {"INV_SiNo", "INV_Estatus", "INV_TipoAlmacen", "INV_TipoDescuento"}
+            Assert.Equal(book & " 1", book & " " & Alm("SELECT COUNT(*) FROM " & GetHeaderTableName(book, AlmConnection) & " WHERE Clave = 'V'").ToString)
+        Next
+    End Sub
+
     ''' <summary>A transfer of a 4 at 2 and b 1 at 3 to the warehouse of project 2 (its lines are captured in the book).</summary>
     Private Shared Function Traspaso(ByVal a As String, ByVal b As String) As Integer
         Dim Linea = Function(c As String, u As Integer, p As Integer) New List(Of CLS_FieldValues) From {

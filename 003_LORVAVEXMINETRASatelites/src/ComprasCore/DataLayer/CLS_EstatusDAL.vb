@@ -211,18 +211,19 @@ Namespace ComprasCore.DataLayer
 #Region " Replicate Methods"
 
         ''' <summary>
-        ''' An EntityObject of Nothing fails at .Id below and is rethrown with this method's prefix.
+        ''' An EntityObject of Nothing fails at .Clave below and is rethrown with this method's prefix.
         ''' The existence check runs against the target database, not the system one.
         ''' </summary>
         Public Function Replicate(ByVal EntityObject As CLS_EstatusInfo, ByVal ConnString As String) As Integer
             Dim id_doc As Integer = 0
             Try
                 Dim _strHeaderTableName As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, ConnString)
-                Dim _DT As DataTable = DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", _strHeaderTableName, EntityObject.Id), ConnString)
+                Dim _DT As DataTable = DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", _strHeaderTableName), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
 
                 If _DT IsNot Nothing AndAlso _DT.Rows.Count > 0 Then
                     ' An existing row keeps its num_doc. The insert branch does not send Id, so a
                     ' new copy's num_doc comes from the target book.
+                    EntityObject.Id = CInt(_DT.Rows(0)("num_doc"))
                     id_doc = Update(EntityObject, ConnString)
                 Else
                     id_doc = Insert(EntityObject, ConnString)

@@ -157,8 +157,7 @@ Namespace ComprasCore.DataLayer
 
         ''' <summary>
         ''' Copies one priority into the database named by ConnString. The record is matched on
-        ''' num_doc = EntityObject.Id. EntityObject must not be Nothing, because Id is read before
-        ''' any check.
+        ''' its Clave. EntityObject must not be Nothing, because Clave is read before any check.
         ''' </summary>
         Public Function Replicate(ByVal EntityObject As CLS_PrioridadInfo, ByVal ConnString As String) As Integer
             Dim res As Integer = 0
@@ -166,8 +165,9 @@ Namespace ComprasCore.DataLayer
                 Dim HeaderTable As String = CoreFoundation.eBOOK.DataLayer.GetHeaderTableName(BookName, ConnString)
                 ' The header table name is resolved against ConnString, so the existence check
                 ' runs on the target database, not the system one.
-                Dim dtResult As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HeaderTable, EntityObject.Id), ConnString)
+                Dim dtResult As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", HeaderTable), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
                 If Not dtResult Is Nothing AndAlso dtResult.Rows.Count > 0 Then
+                    EntityObject.Id = CInt(dtResult.Rows(0)("num_doc"))
                     res = Update(EntityObject, ConnString)
                 Else
                     ' Insert sends only Clave and Descripcion, so the new row's num_doc is

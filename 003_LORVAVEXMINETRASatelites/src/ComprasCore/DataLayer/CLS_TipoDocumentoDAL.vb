@@ -233,10 +233,11 @@ Public Class CLS_TipoDocumentoDAL
             Dim dtResults As DataTable
             Dim HeaderTable As String = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, ConnString)
             'Selecciona el objeto
-            dtResults = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HeaderTable, EntityObject.Id), ConnString)
+            dtResults = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and TipodeDocumento = @TipodeDocumento", HeaderTable), ConnString, New Dictionary(Of String, Object) From {{"@TipodeDocumento", EntityObject.TipodeDocumento}})
 
             'Si hay objeto entonces hace un UPDATE
             If Not dtResults Is Nothing AndAlso dtResults.Rows.Count > 0 Then
+                EntityObject.Id = CInt(dtResults.Rows(0)("num_doc"))
                 iResult = Me.Update(EntityObject, ConnString)
             Else
                 'Inserta nuevo objeto en la base

@@ -159,8 +159,9 @@ Namespace InventCore.DataLayer
             Dim F As Integer = 0
             Try
                 Dim H As String = Functions.GetHeaderTableName(CLS_AlmacenDAL.BookName, ConnString)
-                Dim _dt As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", H, EntityObject.Id), ConnString)
+                Dim _dt As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and ProyectoID = @ProyectoID", H), ConnString, New Dictionary(Of String, Object) From {{"@ProyectoID", EntityObject.ProyectoID}})
                 If _dt IsNot Nothing AndAlso _dt.Rows.Count > 0 Then
+                    EntityObject.Id = CInt(_dt.Rows(0)("num_doc"))
                     Update(EntityObject, ConnString)
                 Else
                     Insert(EntityObject, ConnString)

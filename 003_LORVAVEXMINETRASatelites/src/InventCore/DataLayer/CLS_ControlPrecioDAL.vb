@@ -153,7 +153,7 @@ Public Class CLS_ControlPrecioDAL
         End Try
     End Function
     ''' <summary>
-    ''' Copies a record to the database at ConnString: updates when num_doc already exists there,
+    ''' Copies a record to the database at ConnString: updates when Clave already exists there,
     ''' otherwise inserts. A Nothing EntityObject fails at the lookup, before the null checks in
     ''' Update and Insert.
     ''' </summary>
@@ -161,11 +161,12 @@ Public Class CLS_ControlPrecioDAL
         Dim Id As Integer = 0
         Try
             Dim TableName = eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, ConnString)
-            Dim dt = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", TableName, EntityObject.Id), ConnString)
+            Dim dt = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", TableName), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
 
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 ' The ConnString overloads are required here; the one-argument versions write to
                 ' CONFIG.SystemConnectionString instead.
+                EntityObject.Id = CInt(dt.Rows(0)("num_doc"))
                 Id = Update(EntityObject, ConnString)
             Else
                 Id = Insert(EntityObject, ConnString)

@@ -123,15 +123,16 @@ Namespace InventCore.DataLayer
 #Region "Replicate"
 
         ''' <summary>
-        ''' Updates the record with the same num_doc in the database of ConnString, or inserts it
+        ''' Updates the record with the same Clave in the database of ConnString, or inserts it
         ''' there when that database has none.
         ''' </summary>
         Public Function Replicate(ByVal EntityObject As CLS_EstatusInfo, ByVal ConnString As String) As Integer
             Try
                 Dim TableName As String = Functions.GetHeaderTableName(BookName, ConnString)
-                Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = @num_doc", TableName), ConnString,
-                                                                 New Dictionary(Of String, Object) From {{"@num_doc", EntityObject.Id}})
+                Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", TableName), ConnString,
+                                                                 New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
+                    EntityObject.Id = CInt(DT.Rows(0)("num_doc"))
                     Return Update(EntityObject, ConnString)
                 Else
                     Return Insert(EntityObject, ConnString)

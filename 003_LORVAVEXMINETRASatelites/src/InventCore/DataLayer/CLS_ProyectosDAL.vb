@@ -171,9 +171,10 @@ Namespace InventCore.DataLayer
             Try
                 Dim HTN As String = LORVAVEX.MINETRA.CoreFoundation.eBOOK.DataLayer.GetHeaderTableName(CLS_ProyectosDAL.BookName, ConnString)
                 Dim dt As DataTable
-                dt = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HTN, EntityObject.Id), ConnString)
+                dt = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", HTN), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
 
                 If ((dt IsNot Nothing) AndAlso (dt.Rows.Count > 0)) Then
+                    EntityObject.Id = CInt(dt.Rows(0)("num_doc"))
                     result = Update(EntityObject, ConnString)
                 Else
                     result = Insert(EntityObject, ConnString)

@@ -14,7 +14,7 @@ Namespace InventCore.DataLayer
 
     ''' <summary>
     ''' Data access for the INV_SiNo book. It has the same shape as the brand catalog, but
-    ''' Descripcion takes the place of Nombre and Replicate matches by number.
+    ''' Descripcion takes the place of Nombre and Replicate matches by Clave.
     ''' </summary>
     Public Class CLS_SiNoDAL
 #Region "Constants"
@@ -209,19 +209,19 @@ Namespace InventCore.DataLayer
             Dim objDataTable As DataTable
             Dim strSQLQuery As String
             Dim strHeaderTableName As String
-            ' A Nothing EntityObject fails when Id is read. It comes out of the Catch below as a
+            ' A Nothing EntityObject fails when Clave is read. It comes out of the Catch below as a
             ' prefixed exception.
             Try
                 'Primero, revisar si el registro ya existe.
                 strHeaderTableName = eBOOK.DataLayer.Functions.GetHeaderTableName(Me.BookName, ConnString)
-                ' The existing record is looked up by Id, not by Clave. Id is an Integer, so 7
-                ' gives "where num_doc = 7".
-                strSQLQuery = String.Format("Select * from {0} where num_doc = {1}", strHeaderTableName, EntityObject.Id)
-                objDataTable = SqlHelper.ExecuteDataTable(strSQLQuery, ConnString)
-                ' Update then uses the caller's Id unchanged, which equals the num_doc of the row
-                ' found.
+                ' The existing record is looked up by Clave, not by Id, because each database
+                ' numbers its own records.
+                strSQLQuery = String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", strHeaderTableName)
+                objDataTable = SqlHelper.ExecuteDataTable(strSQLQuery, ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
+                ' Update then uses the num_doc of the row found in place of the caller's Id.
                 If Not objDataTable Is Nothing AndAlso objDataTable.Rows.Count > 0 Then
                     'El Registro ya existe, asi que procedemos a actualizarlo.
+                    EntityObject.Id = CInt(objDataTable.Rows(0)("num_doc"))
                     intReturn = Me.Update(EntityObject, ConnString)
                 Else
                     'No exuste, y tenemos que crearlo

@@ -171,7 +171,7 @@ Public Class CLS_TipoAlmacenDAL
 
 #Region " Replicate "
     ''' <summary>
-    ''' Copies the record to the database in ConnString. It updates the row with the same num_doc if
+    ''' Copies the record to the database in ConnString. It updates the row with the same Clave if
     ''' one exists there, otherwise it inserts. The table name is resolved against ConnString, so
     ''' the target database's own mapping is used.
     ''' </summary>
@@ -182,10 +182,11 @@ Public Class CLS_TipoAlmacenDAL
             TableName = CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, ConnString)
             ' A Nothing EntityObject fails here, before the null checks in Insert or Update, and
             ' surfaces as a "CLS_TipoAlmacenDAL.Replicate:" error.
-            Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", TableName, EntityObject.Id), ConnString)
+            Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", TableName), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 ' Errors from Update or Insert are wrapped twice, e.g.
                 ' "CLS_TipoAlmacenDAL.Replicate: CLS_TipoAlmacenDAL.Update: <message>".
+                EntityObject.Id = CInt(dt.Rows(0)("num_doc"))
                 RowsAffected = Update(EntityObject, ConnString)
             Else
                 ' Insert sends no num_doc, so the number the copy gets is not taken from

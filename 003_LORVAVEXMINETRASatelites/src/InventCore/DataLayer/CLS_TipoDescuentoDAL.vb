@@ -170,7 +170,7 @@ Public Class CLS_TipoDescuentoDAL
 
 #Region " Replicate "
     ''' <summary>
-    ''' Copies the record into the database in ConnString. An existing row with the same num_doc is
+    ''' Copies the record into the database in ConnString. An existing row with the same Clave is
     ''' updated, otherwise a new one is inserted. The lookup uses the table name resolved for that
     ''' target database.
     ''' </summary>
@@ -181,10 +181,11 @@ Public Class CLS_TipoDescuentoDAL
             TableName = CoreFoundation.eBOOK.DataLayer.Functions.GetHeaderTableName(BookName, ConnString)
             ' A Nothing EntityObject fails on this line, ahead of the null checks in Insert and
             ' Update, and is reported as a "CLS_TipoDescuentoDAL.Replicate:" error.
-            Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", TableName, EntityObject.Id), ConnString)
+            Dim dt As DataTable = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", TableName), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 ' A failure below is wrapped twice, e.g. "CLS_TipoDescuentoDAL.Replicate:
                 ' CLS_TipoDescuentoDAL.Update: <message>".
+                EntityObject.Id = CInt(dt.Rows(0)("num_doc"))
                 RowsAffected = Update(EntityObject, ConnString)
             Else
                 ' Insert does not send num_doc, so on this path the copy's number is not set from

@@ -329,9 +329,10 @@ Namespace InventCore.DataLayer
 
                 'primero verificamos si el registro ya existe dentro de la tabla
                 Dim tableName As String = GetHeaderTableName(BookName, ConnString)
-                Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", tableName, EntityObject.Id), ConnString)
+                Dim DT As DataTable = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and TipodeDocumento = @TipodeDocumento", tableName), ConnString, New Dictionary(Of String, Object) From {{"@TipodeDocumento", EntityObject.TipodeDocumento}})
                 If DT IsNot Nothing AndAlso DT.Rows.Count > 0 Then
                     'entonces lo actualizamos
+                    EntityObject.Id = CInt(DT.Rows(0)("num_doc"))
                     Resultado = Update(EntityObject, ConnString)
                 Else
                     'aqui es directamente una inserción

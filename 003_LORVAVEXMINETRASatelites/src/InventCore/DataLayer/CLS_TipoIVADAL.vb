@@ -241,15 +241,15 @@ Namespace InventCore.DataLayer
                 'Determinar si el registro existe o no en la BDD
                 Dim odtEntity As DataTable
                 ' The table name and the existence check both use ConnString, so both come from
-                ' the target database. A Nothing EntityObject fails here on .Id and surfaces as a
+                ' the target database. A Nothing EntityObject fails here on .Tipo and surfaces as a
                 ' "CLS_TipoIVADAL.Replicate:" error.
-                odtEntity = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HeaderTableName, EntityObject.Id), ConnString)
+                odtEntity = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Tipo = @Tipo", HeaderTableName), ConnString, New Dictionary(Of String, Object) From {{"@Tipo", EntityObject.Tipo}})
 
-                ' A target row with the same num_doc is overwritten through Update. Otherwise
-                ' Insert adds a row whose num_doc comes from InsertinBook, not from
-                ' EntityObject.Id.
+                ' A target row with the same Tipo is overwritten through Update, under its own
+                ' num_doc. Otherwise Insert adds a row whose num_doc comes from InsertinBook.
                 If Not odtEntity Is Nothing AndAlso odtEntity.Rows.Count > 0 Then
                     'El registro existe en la BDD
+                    EntityObject.Id = CInt(odtEntity.Rows(0)("num_doc"))
                     Me.Update(EntityObject, ConnString)
                 Else
                     'El registro no existe, proceder a insertarlo

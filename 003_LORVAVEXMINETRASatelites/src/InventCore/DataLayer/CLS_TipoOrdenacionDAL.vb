@@ -239,15 +239,15 @@ Namespace InventCore.DataLayer
                 'Determinar si el registro existe o no en la BDD
                 Dim odtEntity As DataTable
                 ' Both the table name lookup and the existence query go to ConnString, the target
-                ' database. A Nothing EntityObject fails on .Id here and is reported under
+                ' database. A Nothing EntityObject fails on .Clave here and is reported under
                 ' "Replicate".
-                odtEntity = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc = {1}", HeaderTableName, EntityObject.Id), ConnString)
+                odtEntity = SqlHelper.ExecuteDatatable(String.Format("Select * from {0} where num_doc > 0 and Clave = @Clave", HeaderTableName), ConnString, New Dictionary(Of String, Object) From {{"@Clave", EntityObject.Clave}})
 
-                ' An existing num_doc in the target is overwritten by Update. A missing one is
-                ' inserted, and its num_doc is assigned by InsertinBook rather than copied from
-                ' EntityObject.Id.
+                ' An existing Clave in the target is overwritten by Update, under the target's
+                ' num_doc. A missing one is inserted, and its num_doc is assigned by InsertinBook.
                 If Not odtEntity Is Nothing AndAlso odtEntity.Rows.Count > 0 Then
                     'El registro existe en la BDD
+                    EntityObject.Id = CInt(odtEntity.Rows(0)("num_doc"))
                     Me.Update(EntityObject, ConnString)
                 Else
                     'El registro no existe, proceder a insertarlo
