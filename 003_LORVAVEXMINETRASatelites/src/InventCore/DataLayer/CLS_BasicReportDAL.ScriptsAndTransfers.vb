@@ -456,12 +456,13 @@ Namespace InventCore.DataLayer
 
                             Dim _numdocentrada As Integer
 
-                            ' The origin exit document is saved before the destination entry
-                            ' document. Both use the same detail rows and totals, and both carry
-                            ' the transfer Id in REF2.
-                            rslt = _DocGeneralCab.Save(_DocGeneralinfoCab)
-
+                            ' The destination entry document is saved before the origin exit
+                            ' document, so a failed destination save leaves the origin as it was.
+                            ' Both use the same detail rows and totals, and both carry the
+                            ' transfer Id in REF2.
                             _numdocentrada = _Docgeneralent.Save(_DocGeneralinfoent, _configDestino.SystemConnectionString)
+
+                            rslt = _DocGeneralCab.Save(_DocGeneralinfoCab)
 
                             ' The transfer is marked 1 and saved only after both documents exist.
                             ' The recalculation then runs on the destination connection, using the
